@@ -55,6 +55,12 @@ Namespace ModbusDoctor
       ' Gestion de l'application
       Me.Text &= StringTable.GetText88() & My.Application.Info.Version.ToString(2)
 
+      ' Mono lays a ToolStripTextBox out at its text box's preferred width, so the width from the
+      ' resources is kept as the text box's minimum.
+      For Each champ As ToolStripTextBox In New ToolStripTextBox() {Me.TEsclave, Me.TRegistre, Me.TLongueur}
+        champ.TextBox.MinimumSize = champ.Size
+      Next
+
       Me.LModeDecHex.SelectedIndex = 0
       Me.DisplayModeComboBox.SelectedIndex = 2
       Me.LFonctions.SelectedIndex = 2
@@ -94,7 +100,7 @@ Namespace ModbusDoctor
     Private Sub Form_Closing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 
       ' Fermeture de la messagerie
-      Me.master.FermeComm()
+      Me.master.ClosePort()
 
     End Sub
 
@@ -141,35 +147,35 @@ Namespace ModbusDoctor
 
         Case ModbusStatus.Exception
 
-          Me.LStatus.Text = StringTable.GetText93() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText93() & master.GetLastMessage()
 
         Case ModbusStatus.InvalidCrc
 
-          Me.LStatus.Text = StringTable.GetText94() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText94() & master.GetLastMessage()
 
         Case ModbusStatus.IllegalAddress
 
-          Me.LStatus.Text = StringTable.GetText95() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText95() & master.GetLastMessage()
 
         Case ModbusStatus.IllegalDataValue
 
-          Me.LStatus.Text = StringTable.GetText96() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText96() & master.GetLastMessage()
 
         Case ModbusStatus.InvalidAnswer
 
-          Me.LStatus.Text = StringTable.GetText97() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText97() & master.GetLastMessage()
 
         Case ModbusStatus.TimeOut
 
-          Me.LStatus.Text = StringTable.GetText98() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText98() & master.GetLastMessage()
 
         Case ModbusStatus.IllegalFunction
 
-          Me.LStatus.Text = StringTable.GetText99() & master.TexteDerreur()
+          Me.LStatus.Text = StringTable.GetText99() & master.GetLastMessage()
 
         Case Else
 
-          Me.LStatus.Text = String.Format(StringTable.GetText100(), reponse) & master.TexteDerreur()
+          Me.LStatus.Text = String.Format(StringTable.GetText100(), reponse) & master.GetLastMessage()
 
       End Select
 
@@ -182,6 +188,98 @@ Namespace ModbusDoctor
     End Function
 
 
+    ''' <summary>
+    ''' Shows the frame data in ValueGrid: row 0 holds the titles, then one item a row in the
+    ''' display mode, its address in column 0 and its value in column 1, read as FEditValue reads it.
+    ''' </summary>
+    Private Sub AfficheValeurs()
+
+      Dim mode As Integer = Math.Max(Me.DisplayModeComboBox.SelectedIndex, 0)
+      Dim hexa As Boolean = Me.LModeDecHex.SelectedIndex = 1
+      Dim donnees As BitBuffer = Me.trameMaitre.Data
+      ' Bits shown a row in each display mode, and bits of one addressed item: a coil or input is
+      ' one bit, a register 16.
+      Dim taille As Integer = New Integer() {1, 8, 16, 32, 32}(mode)
+      Dim tailleItem As Integer = If(Me.LFonctions.SelectedIndex < 2, 1, 16)
+      Dim bits As Integer = Math.Min(Me.nombreRegistres * tailleItem, donnees.NumOctets() * 8)
+
+      Me.ValueGrid.RepaintEnabled = False
+      Me.ValueGrid.RowCount = 1 + (bits + taille - 1) \ taille
+      Me.ValueGrid.GetColumn(0).SetWidth(80)
+      Me.ValueGrid.GetColumn(1).SetWidth(Me.ValueGrid.Width - 108)
+      Me.ValueGrid(0, 0).SetText(Me.LRegistre.Text)
+      Me.ValueGrid(0, 1).SetText(Me.DisplayModeComboBox.Text)
+      Me.ValueGrid.ForeColor = Me.ColorMsg(Me.etat)
+
+      For ligne As Integer = 1 To Me.ValueGrid.RowCount - 1
+        Dim bit As Integer = (ligne - 1) * taille
+        Dim octet As Integer = bit \ 8
+        Dim adresse As Integer = Me.premierRegistre + bit \ tailleItem
+        Dim valeur As String
+        Select Case mode
+          Case 0
+            valeur = ((donnees.GetByte(octet) >> (bit Mod 8)) And 1).ToString()
+          Case 1
+            If hexa Then
+              valeur = donnees.GetByte(octet).ToString(StringTable.GetText7()) & StringTable.GetText83()
+            Else
+              valeur = donnees.GetByte(octet).ToString()
+            End If
+          Case 2
+            If hexa Then
+              valeur = donnees.GetUShort(octet, Me.CkInvOctets.Checked).ToString(StringTable.GetText84()) & StringTable.GetText83()
+            ElseIf Me.CkNonSigné.Checked Then
+              valeur = donnees.GetUShort(octet, Me.CkInvOctets.Checked).ToString()
+            Else
+              valeur = donnees.GetShort(octet, Me.CkInvOctets.Checked).ToString()
+            End If
+          Case 3
+            If hexa Then
+              valeur = donnees.GetUInt(octet, Me.CkInvMots.Checked, Me.CkInvOctets.Checked).ToString(StringTable.GetText85()) & StringTable.GetText83()
+            ElseIf Me.CkNonSigné.Checked Then
+              valeur = donnees.GetUInt(octet, Me.CkInvMots.Checked, Me.CkInvOctets.Checked).ToString()
+            Else
+              valeur = donnees.GetInt(octet, Me.CkInvMots.Checked, Me.CkInvOctets.Checked).ToString()
+            End If
+          Case Else
+            ' The float is always decimal, as in FEditValue.
+            valeur = donnees.GetFloat(octet, Me.CkInvMots.Checked, Me.CkInvOctets.Checked).ToString(CultureInfo.CurrentUICulture)
+        End Select
+        If hexa Then
+          Me.ValueGrid(ligne, 0).SetText(adresse.ToString(StringTable.GetText84()) & StringTable.GetText83())
+        Else
+          Me.ValueGrid(ligne, 0).SetText(adresse.ToString())
+        End If
+        Me.ValueGrid(ligne, 1).SetText(valeur)
+      Next
+
+      Me.ValueGrid.RepaintEnabled = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Spy mode: logs in InfoGrid the request sent and the reply received, one row each behind its
+    ''' mark, and brings the newest row into view.
+    ''' </summary>
+    Private Sub AfficheEspion()
+
+      If Me.InfoGrid.ColumnCount = 0 Then
+        Me.InfoGrid.ColumnCount = 2
+        Me.InfoGrid.GetColumn(0).SetWidth(30)
+        Me.InfoGrid.GetColumn(1).SetWidth(Me.InfoGrid.Width - 58)
+      End If
+
+      Dim lignes As String(,) = {{StringTable.GetText102(), Me.trameMaitre.BytesToText(Me.trameMaitre.FrameBytes.ToArray())}, _
+                                 {StringTable.GetText103(), Me.trameMaitre.BytesToText(Me.trameMaitre.Response)}}
+      For i As Integer = 0 To 1
+        Me.InfoGrid.AddRow()
+        Me.InfoGrid(Me.InfoGrid.RowCount - 1, 0).SetText(lignes(i, 0))
+        Me.InfoGrid(Me.InfoGrid.RowCount - 1, 1).SetText(lignes(i, 1))
+      Next
+      Me.InfoGrid.CurrentRow = Me.InfoGrid.RowCount - 1
+
+    End Sub
+
     '==============================================================================
     '====  MODIFICATION DES PARAMETRES  ===========================================
     '==============================================================================
@@ -192,7 +290,7 @@ Namespace ModbusDoctor
       Me.MainToolStrip.Enabled = Not Me.EditConf.Visible
       If Me.EditConf.Visible = True Then Exit Sub
 
-      Me.ConnectionStatusLabel.Text = Me.master.TexteBarre()
+      Me.ConnectionStatusLabel.Text = Me.master.GetSettingsSummary()
       Me.configuration.Sauve()
 
     End Sub
@@ -239,7 +337,7 @@ Namespace ModbusDoctor
       Try
         Dim chrono As Stopwatch = Stopwatch.StartNew()
         Me.SuspendLayout()
-        Me.etat = Me.TraiteReponse(Me.master.Transaction(Me.trameMaitre))
+        Me.etat = Me.TraiteReponse(Me.master.Execute(Me.trameMaitre))
         Me.ResumeLayout()
 
         If Me.WindowState = FormWindowState.Minimized Then
@@ -302,7 +400,7 @@ Namespace ModbusDoctor
 
       Try
         Dim chrono As Stopwatch = Stopwatch.StartNew()
-        Me.etat = Me.TraiteReponse(Me.master.Transaction(Me.trameMaitre))
+        Me.etat = Me.TraiteReponse(Me.master.Execute(Me.trameMaitre))
 
         If Me.WindowState = FormWindowState.Minimized Then
           ' When minimized, the display is skipped and each write waits 100 ms.
@@ -406,15 +504,15 @@ Namespace ModbusDoctor
 
       Do
         ' Si la connexion doit être ouverte, mais qu'elle est fermée, on la rouvre.
-        If Me.CkConnexionAuto.Checked AndAlso Not Me.master.EstOuverte() Then
-          Me.master.Ouvrir()
+        If Me.CkConnexionAuto.Checked AndAlso Not Me.master.IsPortOpen() Then
+          Me.master.OpenPort()
         End If
         ' Lecture
         Me.LectureRegistres()
         ' Fermeture de la connexion automatique.
         If Me.CkConnexionAuto.Checked Then
           ' In auto mode the connection is closed after each read.
-          Me.master.FermeComm()
+          Me.master.ClosePort()
         End If
         Application.DoEvents()
       Loop While Me.CyclicCheckBox.Checked
@@ -435,8 +533,8 @@ Namespace ModbusDoctor
 
       Do
         ' Si la connexion doit être ouverte, mais qu'elle est fermée, on la rouvre.
-        If Me.CkConnexionAuto.Checked AndAlso Not Me.master.EstOuverte() Then
-          Me.master.Ouvrir()
+        If Me.CkConnexionAuto.Checked AndAlso Not Me.master.IsPortOpen() Then
+          Me.master.OpenPort()
         End If
 
         ' Ecriture
@@ -620,7 +718,7 @@ Namespace ModbusDoctor
       ' RTU (type 0) gets a taller panel than TCP.
       If Me.configuration.ModbusType = 0 Then Me.EditConf.Size = New Size(237, 228) Else Me.EditConf.Size = New Size(237, 140)
       Me.EditConf.Visible = True
-      Me.PingToolButton.Image = ResourceAccess.GetBitmapOther()
+      Me.PingToolButton.Image = My.Resources.GetBitmapOther()
     End Sub
 
     ''' <summary>
@@ -629,11 +727,11 @@ Namespace ModbusDoctor
     Private Sub EditComm(ByVal sender As Object, ByVal e As System.EventArgs) Handles BConnect.Click
 
       Me.LStatus.ForeColor = Color.Black
-      Me.LStatus.Text = StringTable.GetText127() & Me.master.TexteBarre() & StringTable.GetText128()
+      Me.LStatus.Text = StringTable.GetText127() & Me.master.GetSettingsSummary() & StringTable.GetText128()
 
       ' After a successful open, the transport, connection settings and language cannot change
       ' until a disconnect succeeds.
-      If Me.master.Ouvrir() Then
+      If Me.master.OpenPort() Then
         Me.BConnect.Enabled = False
         Me.ConnectButtonProperty.Enabled = False
         Me.DisconnectButtonProperty.Enabled = True
@@ -651,7 +749,7 @@ Namespace ModbusDoctor
 
     Private Sub EditComm1(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisconnectButtonProperty.Click
 
-      If Me.master.FermeComm() Then
+      If Me.master.ClosePort() Then
         ' Any cyclic run is stopped before the controls are re-enabled.
         Me.StopCycleButton.PerformClick()
 
@@ -677,11 +775,11 @@ Namespace ModbusDoctor
         Case 1
           Me.configuration.ModbusType = Config.ModbusTypes.TCP
           Me.master = Me.configuration.TCPMasterCourant()
-          Me.PingToolButton.Image = ResourceAccess.GetBitmapOther()
+          Me.PingToolButton.Image = My.Resources.GetBitmapOther()
       End Select
 
       Me.configuration.Sauve()
-      Me.ConnectionStatusLabel.Text = Me.master.TexteBarre()
+      Me.ConnectionStatusLabel.Text = Me.master.GetSettingsSummary()
       Me.PingToolButton.Visible = Me.configuration.ModbusType = Config.ModbusTypes.TCP
       Me.SepPing.Visible = Me.PingToolButton.Visible
 
@@ -764,7 +862,7 @@ Namespace ModbusDoctor
       Me.BInfos.Visible = True
       Me.LienTorveTro.Visible = True
 
-      Me.ConnectionStatusLabel.Text = Me.master.TexteBarre()
+      Me.ConnectionStatusLabel.Text = Me.master.GetSettingsSummary()
       Me.AfficheValeurs()
       ' Ré-affichage de la barre des trames
       Me.BarreTrame.Visible = True
@@ -791,7 +889,7 @@ Namespace ModbusDoctor
 
       Try
         ' affichage de l'hourglasse
-        Me.PingToolButton.Image = ResourceAccess.GetBitmapOther()
+        Me.PingToolButton.Image = My.Resources.GetBitmapOther()
         Me.LStatus.Text = String.Format(StringTable.GetText143(), Me.configuration.IP)
         Me.LStatus.ForeColor = Color.Black
         Me.PingToolButton.Invalidate()
@@ -802,19 +900,19 @@ Namespace ModbusDoctor
         Using pinger As New System.Net.NetworkInformation.Ping()
           If pinger.Send(Me.configuration.IP).Status = System.Net.NetworkInformation.IPStatus.Success Then
             ' La requete
-            Me.PingToolButton.Image = ResourceAccess.GetBitmap()
+            Me.PingToolButton.Image = My.Resources.GetBitmap()
             Me.LStatus.Text = StringTable.GetText144()
             Me.LStatus.ForeColor = Color.Black
           Else
             ' Erreur
-            Me.PingToolButton.Image = ResourceAccess.GetBitmapAlt()
+            Me.PingToolButton.Image = My.Resources.GetBitmapAlt()
             Me.LStatus.Text = StringTable.GetText145()
             Me.LStatus.ForeColor = Color.Red
           End If
         End Using
       Catch
 
-        Me.PingToolButton.Image = ResourceAccess.GetBitmapAlt()
+        Me.PingToolButton.Image = My.Resources.GetBitmapAlt()
         Me.LStatus.Text = String.Format(StringTable.GetText146(), Me.configuration.IP)
         Me.LStatus.ForeColor = Color.Red
       End Try
@@ -915,8 +1013,8 @@ Namespace ModbusDoctor
               End If
               ' Writes back to the frame data only when the value changed, and the grid is redrawn
               ' only then.
-              If fenetre.EditField.GetInt(0) <> Me.trameMaitre.Data.GetInt(deplacement) Then
-                Me.trameMaitre.Data.SetInt(fenetre.EditField.GetInt(0), deplacement)
+              If fenetre.EditValue.GetInt(0) <> Me.trameMaitre.Data.GetInt(deplacement) Then
+                Me.trameMaitre.Data.SetInt(fenetre.EditValue.GetInt(0), deplacement)
                 Me.AfficheValeurs()
               End If
             End If

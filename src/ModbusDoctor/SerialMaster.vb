@@ -869,7 +869,7 @@ Namespace ModbusDoctor
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks>For CLR Compliance.</remarks>
-        Public Function GetPortName() As String
+        Public Function GetPortName() As String Implements IModbusMaster.GetPortName
             ' This is the live name of the underlying port, not the PortNames enum.
             Return SerialPortName
         End Function
@@ -879,7 +879,7 @@ Namespace ModbusDoctor
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks>For CLR Compliance.</remarks>
-        Public Function GetLastMessage() As String
+        Public Function GetLastMessage() As String Implements IModbusMaster.GetLastMessage
             Return LastMessage
         End Function
 
@@ -888,7 +888,7 @@ Namespace ModbusDoctor
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks>For CLR Compliance.</remarks>
-        Public Function IsPortOpen() As Boolean
+        Public Function IsPortOpen() As Boolean Implements IModbusMaster.IsPortOpen
             Return Port.IsOpen
 
         End Function
@@ -898,7 +898,7 @@ Namespace ModbusDoctor
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks>For CLR Compliance.</remarks>
-        Public Function GetSettingsSummary() As String
+        Public Function GetSettingsSummary() As String Implements IModbusMaster.GetSettingsSummary
             ' Substring(1) drops the leading character of the enum member names; for example,
             ' x19200 gives "19200" and x8 gives "8". Parity and StopBits use their framework
             ' names, such as "Even" and "One".
@@ -912,7 +912,7 @@ Namespace ModbusDoctor
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetModbusType() As ModbusTypes
+        Public Function GetModbusType() As ModbusTypes Implements IModbusMaster.GetModbusType
             ' This class always reports SerialRTU.
             Return ModbusTypes.SerialRTU
         End Function

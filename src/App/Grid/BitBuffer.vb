@@ -70,6 +70,13 @@ Namespace App.Grid
             End Get
         End Property
 
+        ''' <summary>
+        ''' Count of bytes the buffer holds.
+        ''' </summary>
+        Friend Function NumOctets() As Integer
+            Return Data.Length
+        End Function
+
         Friend Function GetBit(ByVal bit As Integer) As Boolean
             Return GetBit(bit, False)
         End Function

@@ -1070,6 +1070,39 @@ Namespace App.Grid
         End Sub
 
         ''' <summary>
+        ''' Shows the edit box where Paint has placed it, over the current cell, and gives it the focus.
+        ''' </summary>
+        Private Sub BeginEdit()
+            TEdit.Visible = True
+            TEdit.Focus()
+        End Sub
+
+        ''' <summary>
+        ''' Writes the edit box's text into the current cell, if that cell is still in the grid.
+        ''' </summary>
+        Private Sub CommitEdit()
+            If _currentCell.Y <= _lastRow AndAlso _currentCell.X <= _lastColumn Then
+                Me(_currentCell.Y, _currentCell.X).SetText(TEdit.Text)
+                InvalidateIfEnabled()
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Enter ends the edit and keeps the text; Escape ends it and puts the cell's own text back first.
+        ''' </summary>
+        Private Sub TEdit_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            If e.KeyChar = ChrW(Keys.Escape) Then
+                TEdit.Text = Me(_currentCell.Y, _currentCell.X).GetText()
+            ElseIf e.KeyChar <> ChrW(Keys.Enter) Then
+                Exit Sub
+            End If
+            e.Handled = True
+            TEdit.Visible = False
+            CommitEdit()
+            Me.Focus()
+        End Sub
+
+        ''' <summary>
         ''' Leaving the edit box commits its text.
         ''' </summary>
         Private Sub TEdit_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TEdit.LostFocus
@@ -1114,6 +1147,10 @@ Namespace App.Grid
             TEdit.Visible = False
             InvalidateIfEnabled()
             Me.Focus()
+        End Sub
+
+        Private Sub ScrollBar_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles VScrollBar.ValueChanged, HScrollBar.ValueChanged
+            RaiseEvent Scrolled(VScrollBar.Value, HScrollBar.Value)
         End Sub
 
         Private Sub GridControl_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
