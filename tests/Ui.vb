@@ -110,4 +110,33 @@ Friend Module Ui
         Return Values(main)
     End Function
 
+    ''' <summary>
+    ''' Double-clicks a row of ValueGrid and types text as the first 16-bit word of the edit dialog.
+    ''' </summary>
+    Friend Sub EditRow(ByVal main As FModbusDoctor, ByVal row As Integer, ByVal text As String)
+        WhenShown(Function(f) TypeOf f Is FEditValue, Sub(f)
+                                                         Dim dialog As FEditValue = DirectCast(f, FEditValue)
+                                                         dialog.Word16FirstBox.Text = text
+                                                         Press(dialog.Word16FirstBox, Keys.Enter)
+                                                         dialog.OkButton.PerformClick()
+                                                     End Sub)
+        Raise(main.ValueGrid, "CellDoubleClicked", row, 1, ModeSelectionA.Default)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next input box: keeps the value it offered and types the answer.
+    ''' </summary>
+    Friend Sub AnswerInputBox(ByVal answer As String, ByVal offered As List(Of String))
+        WhenShown(Function(f) Not TypeOf f Is FModbusDoctor, Sub(f)
+                                                                 Dim box As TextBox = Descendants(f).OfType(Of TextBox)().Single()
+                                                                 offered.Add(box.Text)
+                                                                 box.Text = answer
+                                                                 f.AcceptButton.PerformClick()
+                                                             End Sub)
+    End Sub
+
+    Friend Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
 End Module
