@@ -67,9 +67,11 @@ Public Class JobTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ReadErrorsShowInTheStatus()
-        Using main As FModbusDoctor = StartOn(False)
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub ReadErrorsShowInTheStatus(ByVal rtu As Boolean)
+        Using main As FModbusDoctor = StartOn(rtu)
             Read(main, 2, "0", "1")
             Assert.StartsWith("Port not available", main.LStatus.Text)
             Assert.Equal(Color.Red, main.ValueGrid.ForeColor)

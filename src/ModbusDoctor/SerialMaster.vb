@@ -461,11 +461,22 @@ Namespace ModbusDoctor
                 Threading.Thread.Sleep(10)
 
                 ' This succeeds only when the count is exactly dlencheck. A reply that ends
-                ' shorter or grows longer never matches and runs to the timeout.
+                ' shorter or grows longer never matches and runs to the timeout, where
+                ' TimeOutStatus still reads an exception reply.
                 If Port.BytesToRead = dlencheck Then Return True
             Loop While (w.ElapsedMilliseconds <= TimeOut)
 
             Return False
+        End Function
+
+        ''' <summary>
+        ''' Status of a reply that did not reach the expected length: an exception reply, shorter
+        ''' than any other, gives its exception; anything else is a time-out.
+        ''' </summary>
+        Private Function TimeOutStatus(ByVal message As ModbusFrame) As ModbusStatus
+            Dim status As ModbusStatus = message.CheckResponse(0)
+            If status = ModbusStatus.OK OrElse status = ModbusStatus.InvalidAnswer Then Return ModbusStatus.TimeOut
+            Return status
         End Function
 
 #End Region
@@ -564,7 +575,7 @@ Namespace ModbusDoctor
                         ' On timeout, Response keeps whatever partial reply arrived, and its text
                         ' goes to LastMessage.
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     ' Exceptions from the builders, the port or the reply handling all end up here
@@ -625,7 +636,7 @@ Namespace ModbusDoctor
                         message.Response = ReadAvailableBytes()
 
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     LastMessage = ex.Message
@@ -680,7 +691,7 @@ Namespace ModbusDoctor
                         message.Response = ReadAvailableBytes()
 
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     LastMessage = ex.Message
@@ -747,7 +758,7 @@ Namespace ModbusDoctor
                         message.Response = ReadAvailableBytes()
 
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     LastMessage = ex.Message
@@ -801,7 +812,7 @@ Namespace ModbusDoctor
                         message.Response = ReadAvailableBytes()
 
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     LastMessage = ex.Message
@@ -854,7 +865,7 @@ Namespace ModbusDoctor
                         message.Response = ReadAvailableBytes()
 
                         LastMessage = message.BytesToText(message.Response)
-                        Return ModbusStatus.TimeOut
+                        Return TimeOutStatus(message)
                     End If
                 Catch ex As Exception
                     LastMessage = ex.Message
