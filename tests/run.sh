@@ -6,6 +6,7 @@ cd "$(dirname "$0")/.."
 top=$PWD
 dotnet build tests/Tests.vbproj -nologo -v q || exit 1
 out=$top/tests/bin/Debug/net48
+runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 gcc -shared -fPIC -o "$out/pty_modem.so" stubs/pty_modem.c -ldl || exit 1
 site=$(mktemp -d)
 cp stubs/site/version.json "$site/"
@@ -19,7 +20,7 @@ sleep 1
 /usr/bin/python3 stubs/modbus_slave.py rtu "$out/SLAVE3" >/dev/null 2>&1 & pids+=($!)
 sleep 2
 SITE_DIR=$site xvfb-run -a env LD_PRELOAD="$out/pty_modem.so" mono \
-  ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe "$out/Tests.dll" -parallel none "$@" | tee "$site/log"
+  "$runner" "$out/Tests.dll" -parallel none "$@" | tee "$site/log"
 status=${PIPESTATUS[0]}
 read -r total errors failed skipped <<< "$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$site/log" | grep -o '[0-9]*' | tr '\n' ' ')"
 echo "$((total - errors - failed - skipped)) passed, $((errors + failed)) failed, $skipped skipped"
