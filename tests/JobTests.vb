@@ -60,7 +60,7 @@ Public Class JobTests
             Assert.Equal({"0", "1", "0"}, Read(main, 1, "1", "3"))
             Assert.Equal({"1002", "1003"}, Read(main, 2, "2", "2"))
             Assert.Equal({"2007"}, Read(main, 3, "7", "1"))
-            Assert.Equal({"7"}, Enumerable.Range(1, 1).Select(Function(r) main.ValueGrid(r, 0).GetText()))
+            Assert.Equal("7", main.ValueGrid(1, 0).GetText())
             Assert.Equal("Requests: 1, answers: 1.", main.LStatus.Text)
             Assert.Equal(Color.Black, main.ValueGrid.ForeColor)
             main.DisconnectButtonProperty.PerformClick()
