@@ -128,6 +128,30 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
+    Public Sub SiteLinkHandsTheAddressToTheBrowser()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim recorder As String = Path.Combine(folder, "browser")
+        Dim record As String = Path.Combine(folder, "address")
+        File.WriteAllText(recorder, "#!/bin/sh" & vbLf & "echo ""$1"" > " & record & vbLf)
+        Process.Start("chmod", "+x " & recorder).WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", recorder)
+        Try
+            Using main As FModbusDoctor = Start()
+                GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main.LienTorveTro, {EventArgs.Empty})
+                Dim waited As Stopwatch = Stopwatch.StartNew()
+                While Not File.Exists(record) AndAlso waited.ElapsedMilliseconds < 5000
+                    Thread.Sleep(50)
+                End While
+                Assert.Equal("http://127.0.0.1:8765/" & vbLf, File.ReadAllText(record))
+                Assert.True(main.Visible)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("BROWSER", Nothing)
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TypingInAGridCellAndScrolling()
         Using main As FModbusDoctor = Start()
             Dim grid As GridControl = main.ValueGrid

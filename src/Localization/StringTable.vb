@@ -748,5 +748,10 @@ Namespace Localization
         Friend Shared Function GetText243() As String
             Return "Microsoft Sans Serif"
         End Function
+
+        ''' <summary>the desktop's opener of addresses, where the shell can't open the site</summary>
+        Friend Shared Function GetText244() As String
+            Return "xdg-open"
+        End Function
     End Class
 End Namespace

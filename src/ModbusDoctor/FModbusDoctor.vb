@@ -882,7 +882,11 @@ Namespace ModbusDoctor
     ''' <param name="sender">application appelante.</param>
     ''' <param name="e">application appelée.</param>
     Private Sub LienTorveTro_Click(sender As Object, e As EventArgs) Handles LienTorveTro.Click
-      Process.Start(StringTable.GetText142())
+      Try
+        Process.Start(StringTable.GetText142())
+      Catch ex As System.ComponentModel.Win32Exception
+        Process.Start(StringTable.GetText244(), StringTable.GetText142())
+      End Try
     End Sub
 
     Private Sub PingHote(ByVal sender As Object, ByVal e As System.EventArgs) Handles PingToolButton.Click
