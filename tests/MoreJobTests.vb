@@ -132,7 +132,7 @@ Public Class MoreJobTests
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim recorder As String = Path.Combine(folder, "browser")
         Dim record As String = Path.Combine(folder, "address")
-        File.WriteAllText(recorder, "#!/bin/sh" & vbLf & "echo ""$1"" > " & record & vbLf)
+        File.WriteAllText(recorder, "#!/bin/sh" & vbLf & "echo ""$1"" > " & record & ".part && mv " & record & ".part " & record & vbLf)
         Process.Start("chmod", "+x " & recorder).WaitForExit()
         Environment.SetEnvironmentVariable("BROWSER", recorder)
         Try
