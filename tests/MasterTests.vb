@@ -31,12 +31,49 @@ Public Class MasterTests
             Assert.Equal(ModbusStatus.TimeOut, mute.ExecuteRequest(Frame()))
         End Using
         silent.Stop()
+        ' A slave whose accept queue is full answers only after the time-out: the master gives up
+        ' and stays unconnected.
+        Dim busy As New TcpListener(IPAddress.Loopback, 0)
+        busy.Start(1)
+        Dim fillers As TcpClient() = {New TcpClient("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port), New TcpClient("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port)}
+        Using late As New TcpMaster("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port) With {.TimeOut = 200}
+            Assert.False(late.Connect())
+            busy.AcceptTcpClient().Close()
+            busy.AcceptTcpClient().Close()
+            Thread.Sleep(1500)
+            Assert.False(late.Connected)
+            Assert.Equal(ModbusStatus.PortNotAvailable, late.ExecuteRequest(Frame()))
+        End Using
+        busy.Stop()
         Assert.True(master.Connect())
         Dim outside As New ModbusFrame(1, FunctionCodes.ReadInputRegister, 99, 2)
         Assert.Equal(ModbusStatus.IllegalAddress, master.ExecuteRequest(outside))
         Assert.StartsWith("00 00 00 00 00 03 01 84 02 ", master.LastMessage)
         Assert.True(master.Disconnect())
         Assert.False(master.Connected)
+    End Sub
+
+    <Fact>
+    Public Sub TcpReplyInTwoSegments()
+        Dim slave As New TcpListener(IPAddress.Loopback, 0)
+        slave.Start()
+        Dim serving As Task = Task.Run(Sub()
+                                           Using peer As TcpClient = slave.AcceptTcpClient()
+                                               Dim request(11) As Byte
+                                               peer.GetStream().Read(request, 0, 12)
+                                               peer.GetStream().Write({0, 0, 0, 0, 0, 7, 1, 3, 4}, 0, 9)
+                                               Thread.Sleep(100)
+                                               peer.GetStream().Write({3, &HE8, 3, &HE9}, 0, 4)
+                                           End Using
+                                       End Sub)
+        Using master As New TcpMaster("127.0.0.1", CType(slave.LocalEndpoint, IPEndPoint).Port)
+            Assert.True(master.Connect())
+            Dim reply As New ModbusFrame(1, FunctionCodes.ReadHoldingRegister, 0, 2)
+            Assert.Equal(ModbusStatus.OK, master.ExecuteRequest(reply))
+            Assert.Equal({1000S, 1001S}, {reply.Data.GetShort(0), reply.Data.GetShort(2)})
+        End Using
+        serving.Wait()
+        slave.Stop()
     End Sub
 
     <Fact>
@@ -65,6 +102,7 @@ Public Class MasterTests
                 Dim good As New List(Of Byte) From {1, 3, 2, 3, &HE8}
                 Crc16.AppendCrc(good)
                 Assert.Equal(ModbusStatus.OK, answer(good))
+                Assert.Equal(ModbusStatus.OK, answer(New List(Of Byte)(good.Concat({CByte(0)}))))
             End Using
             Assert.True(master.ClosePort())
             Assert.False(master.IsPortOpen())

@@ -36,6 +36,15 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
+    Public Sub EditDialogKeepsAFloatLeftAsShown()
+        ' 7FC00001 is a NaN with a payload, shown as "NaN".
+        Using dialog As New FEditValue(&H1US, &H7FC0US, True)
+            Press(dialog.FloatBox, Keys.Enter)
+            Assert.Equal(&H7FC00001UI, dialog.EditValue.GetUInt(0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SpyModeLogsRequestsAndReplies()
         Using main As FModbusDoctor = StartOn(False)
             main.CkConnexionAuto.Checked = True
@@ -46,8 +55,15 @@ Public Class MoreJobTests
             Assert.Equal({"Tx", "00 00 00 00 00 06 01 03 00 00 00 01 "}, {main.InfoGrid(0, 0).GetText(), main.InfoGrid(0, 1).GetText()})
             Assert.Equal("Rx", main.InfoGrid(1, 0).GetText())
             Assert.StartsWith("00 00 00 00 00 05 01 03 02 03 E8 ", main.InfoGrid(1, 1).GetText())
+            main.InfoGrid.CurrentColumn = 1
             main.BEffaceEspion.PerformClick()
             Assert.Equal(0, main.InfoGrid.RowCount)
+            Assert.Equal(1, main.InfoGrid.CurrentColumn)
+            ' Register 30 read from slave 1, then written to slave 2 over the same range.
+            Read(main, 2, "30", "1")
+            Enter(main.TEsclave, "2")
+            main.WriteButton.PerformClick()
+            Assert.Equal("00 00 00 00 00 06 02 06 00 1E 00 00 ", main.InfoGrid(2, 1).GetText())
             main.BModeEspion.PerformClick()
             Assert.True(main.BInfos.Visible)
             Assert.False(main.BEffaceEspion.Enabled)

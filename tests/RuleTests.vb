@@ -103,6 +103,17 @@ Public Class RuleTests
         buffer.SetString("ABCD", BitBuffer.EncodingKind.Ascii, True, True)
         Assert.Equal("DCBA", Text.Encoding.ASCII.GetString(buffer.Data, 0, 4))
         Assert.Equal("Out of range", buffer.GetString(12, 8, BitBuffer.EncodingKind.Ascii))
+        Dim full As New BitBuffer(8)
+        full.SetString("ABCDEFGH", BitBuffer.EncodingKind.Ascii)
+        Assert.Equal("ABCDEFGH", full.GetString(0, 8, BitBuffer.EncodingKind.Ascii))
+        Assert.Equal("DEFGH", full.GetString(3, 5, BitBuffer.EncodingKind.Ascii))
+        Assert.Equal("ABCDEF", full.GetString(0, 6, BitBuffer.EncodingKind.Ascii))
+        buffer.Clear()
+        buffer.SetString("AB", BitBuffer.EncodingKind.Unicode)
+        Assert.Equal("AB", buffer.GetString(0, 16, BitBuffer.EncodingKind.Unicode))
+        buffer.Clear()
+        buffer.SetString("AB", BitBuffer.EncodingKind.Utf32)
+        Assert.Equal("AB", buffer.GetString(0, 16, BitBuffer.EncodingKind.Utf32))
         Assert.Equal(0US, buffer.GetUShort(15))
         Assert.Equal(0, buffer.GetInt(13))
         Assert.Equal("--------", buffer.GetBitString(16))
@@ -122,6 +133,8 @@ Public Class RuleTests
         copy.SerialPortName = "ttyS0"
         Assert.Equal("COM7", copy.GetPortName())
         Assert.Equal("COM1 19200,8,Even,One", SerialMaster.FromXml("").GetSettingsSummary())
+        Dim high As New SerialMaster("COM21", 9600, IO.Ports.Parity.None, 8, IO.Ports.StopBits.One, 300)
+        Assert.Equal("COM21", SerialMaster.FromXml(high.ToXml()).GetPortName())
     End Sub
 
     <Fact>

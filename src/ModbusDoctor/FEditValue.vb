@@ -291,10 +291,10 @@ Public Class FEditValue
 
     Private Sub LostFocusFloat()
         Dim f As Single
-        ' The same culture formats FloatBox in Refresher, so a displayed value parses back. Both
-        ' places must change together.
+        ' The same culture formats FloatBox in Refresher. Text left as Refresher wrote it is not
+        ' parsed back, since a NaN or a rounded value would not give the same four bytes again.
         Dim ci As CultureInfo = CultureInfo.CurrentUICulture
-        If Single.TryParse(FloatBox.Text, NumberStyles.Float, ci, f) Then
+        If FloatBox.Text <> EditValue.GetFloat(0, SwapWordsCheck.Checked, SwapOctetsCheck.Checked).ToString(ci) AndAlso Single.TryParse(FloatBox.Text, NumberStyles.Float, ci, f) Then
             EditValue.SetFloat(f, 0, SwapWordsCheck.Checked, SwapOctetsCheck.Checked)
         End If
         Refresher()

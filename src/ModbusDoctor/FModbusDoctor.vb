@@ -370,10 +370,10 @@ Namespace ModbusDoctor
 
       Me.compteurs(0) += 1
 
-      ' When the address or quantity no longer matches the current frame, a new frame is built and
-      ' the old data is carried over. The loop copies 65 four-byte values at offsets 0, 4, … 256,
-      ' so values typed in the grid survive a change of range.
-      If Me.trameMaitre.StartAddress <> Me.premierRegistre OrElse Me.trameMaitre.GetQuantity() <> Me.nombreRegistres Then
+      ' When the slave, address or quantity no longer matches the current frame, a new frame is
+      ' built and the old data is carried over. The loop copies 65 four-byte values at offsets 0,
+      ' 4, … 256, so values typed in the grid survive a change of range.
+      If Me.trameMaitre.SlaveAddress <> Me.adresseEsclave OrElse Me.trameMaitre.StartAddress <> Me.premierRegistre OrElse Me.trameMaitre.GetQuantity() <> Me.nombreRegistres Then
         Dim trame As New ModbusFrame(Me.adresseEsclave, FunctionCodes.WriteMultipleRegisters, Me.premierRegistre, Me.nombreRegistres)
         For i As Integer = 0 To 64
           trame.Data.SetInt(Me.trameMaitre.Data.GetInt(i * 4), i * 4)
@@ -539,6 +539,10 @@ Namespace ModbusDoctor
 
         ' Ecriture
         Me.EcritureRegistres()
+        ' Fermeture de la connexion automatique.
+        If Me.CkConnexionAuto.Checked Then
+          Me.master.ClosePort()
+        End If
         Application.DoEvents()
 
       Loop While Me.CyclicCheckBox.Checked

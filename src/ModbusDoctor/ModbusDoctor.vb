@@ -32,6 +32,7 @@ Public Class TcpMaster
     End Sub
     Friend Function Connect() As Boolean Implements IModbusMaster.OpenPort
         Try
+            If _objSocket IsNot Nothing Then _objSocket.Close()
             _objSocket = New TcpClient
 
             Dim connectResult As IAsyncResult = _
@@ -43,15 +44,17 @@ Public Class TcpMaster
 
             ' IsCompleted is also true when the attempt ended in failure, such as a refused
             ' connection. GetStream then throws on the unconnected client and the catch returns
-            ' False.
+            ' False. A client that failed or is still connecting after TimeOut is closed.
             connectResult.AsyncWaitHandle.WaitOne(TimeOut, False)
             If (connectResult.IsCompleted) Then
                 _objStream = _objSocket.GetStream
                 Return True
             Else
+                _objSocket.Client.Close()
                 Return False
             End If
         Catch ex As Exception
+            _objSocket.Client.Close()
             Return False
         End Try
     End Function
@@ -112,12 +115,18 @@ Public Class TcpMaster
         Return False
     End Function
     Private Function ReadFromStream() As Byte()
-        ' A VB array bound is inclusive, so the buffer is one byte longer than the Available count
-        ' read here. Read fills only what is already buffered.
-        Dim incomingBytes(_objSocket.Available) As Byte
+        ' A VB array bound is inclusive, so the buffer holds the Available count read here. Read
+        ' fills only what is already buffered; while the MBAP length (bytes 4 and 5) counts more
+        ' bytes than have arrived, the next segments are waited for and added.
+        Dim incomingBytes(_objSocket.Available - 1) As Byte
         If _objSocket.Available > 0 Then
             _objStream.Read(incomingBytes, 0, incomingBytes.Length)
         End If
+        While incomingBytes.Length >= 6 AndAlso incomingBytes.Length < 6 + incomingBytes(4) * 256 + incomingBytes(5) AndAlso DataAvailable()
+            Dim received As Integer = incomingBytes.Length
+            ReDim Preserve incomingBytes(received + _objSocket.Available - 1)
+            _objStream.Read(incomingBytes, received, incomingBytes.Length - received)
+        End While
         Return incomingBytes
     End Function
     Private Sub WriteXmitToStream(ByVal pMessage As List(Of Byte))

@@ -97,9 +97,10 @@ Namespace ModbusDoctor
 
 
         ''' <summary>
-        '''Represents the property used to set and get the serial port name.
+        '''Represents the property used to set and get the serial port name. SerialPortName carries
+        ''' the name in XML, so a port past COM20 is not replaced on load.
         ''' </summary>
-        <Browsable(False)> _
+        <Browsable(False), XmlIgnore()> _
         Public Property PortName() As PortNames
             Get
                 Dim portNamestring As PortNames
@@ -412,16 +413,12 @@ Namespace ModbusDoctor
         ''' <summary>
         '''This method gets every availabe byte in the buffer
         '''If No byte is found it returns an empty array.
-        '''Be Aware the lenght of the Array is at last equal to 1
         ''' </summary>
         ''' <returns>Byte Array</returns>
         Private Function ReadAvailableBytes() As Byte()
-            ' VB arrays are declared by upper bound, so this array holds BytesToRead + 1 elements.
-            ' For example, 8 waiting bytes give a 9-byte array whose last byte stays 0 unless
-            ' another byte arrives between the two reads. With nothing waiting, it is a single
-            ' zero byte. Callers therefore pass an explicit length to IsValidCrc instead of using
-            ' Response.Length.
-            Dim rcvBytes(Port.BytesToRead) As Byte
+            ' VB arrays are declared by upper bound, so this array holds BytesToRead elements.
+            ' Callers pass an explicit length to IsValidCrc, since a longer reply is read whole.
+            Dim rcvBytes(Port.BytesToRead - 1) As Byte
             If Port.BytesToRead > 0 Then Port.Read(rcvBytes, 0, rcvBytes.Length)
 
             Return rcvBytes
@@ -440,7 +437,7 @@ Namespace ModbusDoctor
         ''' </summary>
         Private Sub DiscardBuffers()
             ' Stale input is dropped before sending, so bytes from an earlier or late reply cannot
-            ' count toward the exact length that WaitForBytes waits for.
+            ' count toward the length that WaitForBytes waits for.
             Port.DiscardInBuffer()
             Port.DiscardOutBuffer()
         End Sub
@@ -460,10 +457,9 @@ Namespace ModbusDoctor
                 ' run about one sleep past TimeOut.
                 Threading.Thread.Sleep(10)
 
-                ' This succeeds only when the count is exactly dlencheck. A reply that ends
-                ' shorter or grows longer never matches and runs to the timeout, where
-                ' TimeOutStatus still reads an exception reply.
-                If Port.BytesToRead = dlencheck Then Return True
+                ' This succeeds once dlencheck bytes have arrived. A shorter reply runs to the
+                ' timeout, where TimeOutStatus still reads an exception reply.
+                If Port.BytesToRead >= dlencheck Then Return True
             Loop While (w.ElapsedMilliseconds <= TimeOut)
 
             Return False

@@ -287,7 +287,7 @@ Namespace App.Grid
         ''' Returns a fixed text instead of throwing when ad + length passes the end of Data. Within
         ''' each 4-byte group, swapWord alone swaps the bytes of each 16-bit pair, swapByte alone
         ''' swaps the two pairs, and both reverse the group. With ad 0 this is the inverse of
-        ''' SetString.
+        ''' SetString. A last group that passes the end of Data reads zeros there.
         ''' </summary>
         Friend Function GetString(ByVal ad As Integer, ByVal length As Integer, ByVal kind As EncodingKind, Optional ByVal swapByte As Boolean = False, Optional ByVal swapWord As Boolean = False) As String
             If ad + length > Data.Length Then
@@ -296,29 +296,29 @@ Namespace App.Grid
                 Dim textEncoding As Encoding = Nothing
                 Dim stbuffer(length + 4) As Byte
                 Dim endIndex As Integer
-                For i As Integer = 0 To stbuffer.Length - 4 Step 4
+                For i As Integer = 0 To length - 1 Step 4
                     If swapWord Then
                         If swapByte Then
-                            stbuffer(i) = Data(ad + i + 3)
-                            stbuffer(i + 1) = Data(ad + i + 2)
-                            stbuffer(i + 2) = Data(ad + i + 1)
-                            stbuffer(i + 3) = Data(ad + i)
+                            stbuffer(i) = GetByte(ad + i + 3)
+                            stbuffer(i + 1) = GetByte(ad + i + 2)
+                            stbuffer(i + 2) = GetByte(ad + i + 1)
+                            stbuffer(i + 3) = GetByte(ad + i)
                         Else
-                            stbuffer(i) = Data(ad + i + 1)
-                            stbuffer(i + 1) = Data(ad + i)
-                            stbuffer(i + 2) = Data(ad + i + 3)
-                            stbuffer(i + 3) = Data(ad + i + 2)
+                            stbuffer(i) = GetByte(ad + i + 1)
+                            stbuffer(i + 1) = GetByte(ad + i)
+                            stbuffer(i + 2) = GetByte(ad + i + 3)
+                            stbuffer(i + 3) = GetByte(ad + i + 2)
                         End If
                     ElseIf swapByte Then
-                        stbuffer(i) = Data(ad + i + 2)
-                        stbuffer(i + 1) = Data(ad + i + 3)
-                        stbuffer(i + 2) = Data(ad + i)
-                        stbuffer(i + 3) = Data(ad + i + 1)
+                        stbuffer(i) = GetByte(ad + i + 2)
+                        stbuffer(i + 1) = GetByte(ad + i + 3)
+                        stbuffer(i + 2) = GetByte(ad + i)
+                        stbuffer(i + 3) = GetByte(ad + i + 1)
                     Else
-                        stbuffer(i) = Data(ad + i)
-                        stbuffer(i + 1) = Data(ad + i + 1)
-                        stbuffer(i + 2) = Data(ad + i + 2)
-                        stbuffer(i + 3) = Data(ad + i + 3)
+                        stbuffer(i) = GetByte(ad + i)
+                        stbuffer(i + 1) = GetByte(ad + i + 1)
+                        stbuffer(i + 2) = GetByte(ad + i + 2)
+                        stbuffer(i + 3) = GetByte(ad + i + 3)
                     End If
                 Next
                 Select Case kind
@@ -334,18 +334,18 @@ Namespace App.Grid
                         textEncoding = Encoding.UTF32
                 End Select
                 endIndex = -1
-                ' For Unicode and UTF-32 the text ends at the first two consecutive zero bytes at
-                ' any offset, not only on a character boundary. Other encodings end at the first
-                ' zero byte.
+                ' For Unicode and UTF-32 the text ends at the first character whose two or four
+                ' bytes are all zero. Other encodings end at the first zero byte.
                 If kind = EncodingKind.Utf32 Or kind = EncodingKind.Unicode Then
-                    For i As Integer = 0 To stbuffer.Length - 2
-                        If stbuffer(i) = 0 And stbuffer(i + 1) = 0 Then
+                    Dim width As Integer = If(kind = EncodingKind.Utf32, 4, 2)
+                    For i As Integer = 0 To length - width Step width
+                        If stbuffer(i) = 0 And stbuffer(i + 1) = 0 And stbuffer(i + width - 2) = 0 And stbuffer(i + width - 1) = 0 Then
                             endIndex = i
                             Exit For
                         End If
                     Next
                 Else
-                    For i As Integer = 0 To stbuffer.Length - 1
+                    For i As Integer = 0 To length - 1
                         If stbuffer(i) = 0 Then
                             endIndex = i
                             Exit For

@@ -71,7 +71,7 @@ Namespace App.Grid
         ''' <remarks></remarks>
         Friend Shared Function IsValidCrc(ByVal message As Byte(), ByVal length As Integer) As Boolean
             'Controllo se il messaggio ha il numero di byte specificato
-            If (length - 1) > message.Length Then
+            If length > message.Length Then
                 Return False
             End If
 

@@ -231,11 +231,11 @@ Namespace App.Grid
             End If
             ' Keeps the current cell within range after a resize. A negative coordinate moves to
             ' the first non-frozen index.
-            If _currentCell.X > _lastFrozenColumn + _lastColumn Then
-                _currentCell.X = _lastFrozenColumn + _lastColumn
+            If _currentCell.X > _lastColumn Then
+                _currentCell.X = _lastColumn
             End If
-            If _currentCell.Y > _lastFrozenRow + _lastRow Then
-                _currentCell.Y = _lastFrozenRow + _lastRow
+            If _currentCell.Y > _lastRow Then
+                _currentCell.Y = _lastRow
             End If
             If _currentCell.X < 0 Then
                 _currentCell.X = _lastFrozenColumn + 1
@@ -841,7 +841,7 @@ Namespace App.Grid
         ''' columns and sorts their text by its parsed numeric value.
         ''' </summary>
         Public Sub SortByColumn(ByVal columnIndex As Integer, Optional ByVal descending As Boolean = False, Optional ByVal numericText As Boolean = False)
-            If columnIndex >= 0 And columnIndex < ColumnCount Then
+            If columnIndex >= 0 And columnIndex < ColumnCount And RowCount >= FrozenRowCount Then
                 _updating = True
                 Me.ParentForm.Cursor = Cursors.WaitCursor
                 ' Number of data rows. When there are none, the sort has nothing to do.
@@ -1860,6 +1860,7 @@ Namespace App.Grid
                 Dim copy As New CellStyle
                 copy._backColor = _backColor
                 copy._foreColor = _foreColor
+                copy._alignment = _alignment
                 copy._font = DirectCast(_font.Clone(), Font)
                 copy._stringFormat = DirectCast(_stringFormat.Clone(), StringFormat)
                 If _backgroundImage IsNot Nothing Then
