@@ -108,7 +108,7 @@ Public Class MoreJobTests
                                                                  cancel = DirectCast(f, FEditValue).CancelButton.Text
                                                                  DirectCast(f, FEditValue).CancelButton.PerformClick()
                                                              End Sub)
-                Raise(main.ValueGrid, "CellDoubleClicked", 1, 1, ModeSelectionA.Default)
+                Raise(main.ValueGrid, "CellDoubleClicked", 1, 1, CellArea.Body)
                 Assert.Equal("Annuler", cancel)
                 main.Ben.PerformClick()
                 Assert.Equal({"Read", "Settings", "Bytes", "Close"}, {main.ReadButton.Text, main.ConnectButtonProperty.Text, CStr(main.DisplayModeComboBox.Items(1)), Panel(main).BFermer.Text})

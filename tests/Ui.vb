@@ -120,7 +120,7 @@ Friend Module Ui
                                                          Press(dialog.Word16FirstBox, Keys.Enter)
                                                          dialog.OkButton.PerformClick()
                                                      End Sub)
-        Raise(main.ValueGrid, "CellDoubleClicked", row, 1, ModeSelectionA.Default)
+        Raise(main.ValueGrid, "CellDoubleClicked", row, 1, CellArea.Body)
     End Sub
 
     ''' <summary>

@@ -495,16 +495,16 @@ Partial Class FModbusDoctor
     Me.InfoGrid.FrozenColumnCount = 0
     Me.InfoGrid.LabelTextColor = System.Drawing.Color.Black
     Me.InfoGrid.FrozenRowCount = 0
-    Me.InfoGrid.Style = ModeSelectionB.Tertiary
+    Me.InfoGrid.Style = GridLines.Both
     Me.InfoGrid.GridColor = System.Drawing.Color.Lavender
     Me.InfoGrid.Name = StringTable.GetText204()
     Me.InfoGrid.AllowResize = False
     Me.InfoGrid.RowCount = 0
     Me.InfoGrid.SelectedBackColor = System.Drawing.Color.Black
-    Me.InfoGrid.SelectionAppearance = ToggleState.Default
+    Me.InfoGrid.SelectionAppearance = SelectionColors.Inverted
     Me.InfoGrid.SelectedTextColor = System.Drawing.Color.White
-    Me.InfoGrid.SelectionMode = PriorityLevel.Default
-    Me.InfoGrid.ScrollBars = ChannelKind.Tertiary
+    Me.InfoGrid.SelectionMode = GridSelectionMode.None
+    Me.InfoGrid.ScrollBars = GridScrollBars.Both
     '
     'ValueGrid
     '
@@ -520,16 +520,16 @@ Partial Class FModbusDoctor
     Me.ValueGrid.FrozenColumnCount = 1
     Me.ValueGrid.LabelTextColor = System.Drawing.Color.Black
     Me.ValueGrid.FrozenRowCount = 1
-    Me.ValueGrid.Style = ModeSelectionB.Tertiary
+    Me.ValueGrid.Style = GridLines.Both
     Me.ValueGrid.GridColor = System.Drawing.Color.Gray
     Me.ValueGrid.Name = StringTable.GetText205()
     Me.ValueGrid.AllowResize = False
     Me.ValueGrid.RowCount = 1
     Me.ValueGrid.SelectedBackColor = System.Drawing.Color.LightSteelBlue
-    Me.ValueGrid.SelectionAppearance = ToggleState.Primary
+    Me.ValueGrid.SelectionAppearance = SelectionColors.Custom
     Me.ValueGrid.SelectedTextColor = System.Drawing.Color.White
-    Me.ValueGrid.SelectionMode = PriorityLevel.Tertiary
-    Me.ValueGrid.ScrollBars = ChannelKind.Secondary
+    Me.ValueGrid.SelectionMode = GridSelectionMode.Cell
+    Me.ValueGrid.ScrollBars = GridScrollBars.Vertical
     '
     'HSeparateur3
     '

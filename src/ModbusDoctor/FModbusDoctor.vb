@@ -983,7 +983,7 @@ Namespace ModbusDoctor
     ''' <param name="ligne">coordonnée de la ligne testée.</param>
     ''' <param name="colonne">coordonnée de la colonne testée.</param>
     ''' <param name="ag">argument grille testée.</param>
-    Private Sub AfficheSaisieInterdite(ligne As Integer, colonne As Integer, ag As ModeSelectionA) Handles ValueGrid.CellDoubleClicked
+    Private Sub AfficheSaisieInterdite(ligne As Integer, colonne As Integer, ag As CellArea) Handles ValueGrid.CellDoubleClicked
       If Me.LFonctions.SelectedIndex > 1 Then
         Dim deplacement As Integer
         Select Case Me.DisplayModeComboBox.SelectedIndex

@@ -40,15 +40,15 @@ Namespace App.Grid
         Private _updating As Boolean = False
         Private _currentCell As Point = New Point(0, 0)
         ''' <summary>
-        ''' Primary highlights the current row, Secondary the current column, Tertiary only the
+        ''' Row highlights the current row, Column the current column, Cell only the
         ''' current cell (see Paint).
         ''' </summary>
-        Private _selectionMode As PriorityLevel = PriorityLevel.Tertiary
-        Private _gridLines As ModeSelectionB = ModeSelectionB.Tertiary
+        Private _selectionMode As GridSelectionMode = GridSelectionMode.Cell
+        Private _gridLines As GridLines = GridLines.Both
         Friend _gridColor As Color = Color.Gray
-        Private _scrollBars As ChannelKind = ChannelKind.Tertiary
+        Private _scrollBars As GridScrollBars = GridScrollBars.Both
         Private _allowEditing As Boolean = False
-        Friend _selectionPalette As ToggleState = ToggleState.Default
+        Friend _selectionPalette As SelectionColors = SelectionColors.Inverted
         Friend _selectedTextColor As Color = Color.White
         Friend _selectedBackColor As Color = Color.Black
         Friend _labelTextColor As Color = Color.Black
@@ -123,9 +123,9 @@ Namespace App.Grid
                         TEdit.Height = cellSize.Y - 2
                     End If
                     ' State 1 tells DrawCell to use the selected colours.
-                    If (_selectionMode = PriorityLevel.Primary AndAlso _currentCell.Y = rowIndex) Or _
-                       (_selectionMode = PriorityLevel.Secondary AndAlso _currentCell.X = columnIndex) Or _
-                       (_selectionMode = PriorityLevel.Tertiary AndAlso _currentCell.X = columnIndex AndAlso _currentCell.Y = rowIndex) Then
+                    If (_selectionMode = GridSelectionMode.Row AndAlso _currentCell.Y = rowIndex) Or _
+                       (_selectionMode = GridSelectionMode.Column AndAlso _currentCell.X = columnIndex) Or _
+                       (_selectionMode = GridSelectionMode.Cell AndAlso _currentCell.X = columnIndex AndAlso _currentCell.Y = rowIndex) Then
                         DirectCast(_rows(rowIndex), Row).GetCell(columnIndex).DrawCell(e.Graphics, cellPos, cellSize, 1)
                     Else
                         DirectCast(_rows(rowIndex), Row).GetCell(columnIndex).DrawCell(e.Graphics, cellPos, cellSize, 0)
@@ -291,15 +291,15 @@ Namespace App.Grid
                     If columnIndex <= _lastFrozenColumn Then
                         newRow.SetCell(columnIndex, New LabelCell(_defaultStyle, Me), format)
                     Else
-                        ' The cell class follows the column type: Default gives text, Primary
-                        ' gives numeric, Secondary gives date. Any other value leaves the slot
+                        ' The cell class follows the column type: Text, Numeric or
+                        ' DateTime. Any other value leaves the slot
                         ' Nothing.
                         Select Case _columns.GetAt(columnIndex).GetColumnType()
-                            Case StatusLevel.Default
+                            Case ColumnType.Text
                                 newRow.SetCell(columnIndex, New TextCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
-                            Case StatusLevel.Primary
+                            Case ColumnType.Numeric
                                 newRow.SetCell(columnIndex, New NumericCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
-                            Case StatusLevel.Secondary
+                            Case ColumnType.DateTime
                                 newRow.SetCell(columnIndex, New DateCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
                         End Select
                     End If
@@ -313,8 +313,8 @@ Namespace App.Grid
         ''' rows fit. With LargeChange = 1 the bar can reach that value.
         ''' </summary>
         Private Sub UpdateScrollBars()
-            ' An empty grid or ScrollBars = Default hides both bars and resets them to 0.
-            If _lastColumn < 0 Or _lastRow < 0 Or _scrollBars = ChannelKind.Default Then
+            ' An empty grid or ScrollBars = None hides both bars and resets them to 0.
+            If _lastColumn < 0 Or _lastRow < 0 Or _scrollBars = GridScrollBars.None Then
                 HScrollBar.Visible = False
                 VScrollBar.Visible = False
                 HScrollBar.Maximum = 0
@@ -322,7 +322,7 @@ Namespace App.Grid
                 Exit Sub
             End If
             Dim total As Integer
-            If _scrollBars = ChannelKind.Tertiary Or _scrollBars = ChannelKind.Primary Then
+            If _scrollBars = GridScrollBars.Both Or _scrollBars = GridScrollBars.Horizontal Then
                 ' Adds widths from the last column backwards until they no longer fit in Width -
                 ' 28. Example: 10 columns of 50 and Width 200 give a limit of 172. The sum reaches
                 ' 200 at index 6, so Maximum = 7, and at Value 7 columns 7..9 (150 px) fit.
@@ -346,7 +346,7 @@ Namespace App.Grid
                 HScrollBar.Maximum = 0
             End If
             ' Same method for rows, with Height - 28 as the limit.
-            If _scrollBars = ChannelKind.Tertiary Or _scrollBars = ChannelKind.Secondary Then
+            If _scrollBars = GridScrollBars.Both Or _scrollBars = GridScrollBars.Vertical Then
                 total = 0
                 For rowIndex As Integer = _lastRow To 0 Step -1
                     total += DirectCast(_rows(rowIndex), Row).GetHeight()
@@ -425,11 +425,11 @@ Namespace App.Grid
             For rowIndex As Integer = FrozenRowCount To _lastRow
                 currentRow = DirectCast(_rows(rowIndex), Row)
                 Select Case _columns.GetAt(columnIndex).GetColumnType()
-                    Case StatusLevel.Default
+                    Case ColumnType.Text
                         currentRow.SetCell(columnIndex, New TextCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
-                    Case StatusLevel.Primary
+                    Case ColumnType.Numeric
                         currentRow.SetCell(columnIndex, New NumericCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
-                    Case StatusLevel.Secondary
+                    Case ColumnType.DateTime
                         currentRow.SetCell(columnIndex, New DateCell(_defaultStyle, Me), _columns.GetAt(columnIndex)._formatInfo)
                 End Select
             Next
@@ -608,22 +608,22 @@ Namespace App.Grid
         ''' Bit 1 draws horizontal grid lines and bit 2 draws vertical ones (see Cell.DrawCell).
         ''' </summary>
         <Category("GridAppearance")> _
-        Public Property Style() As ModeSelectionB
+        Public Property Style() As GridLines
             Get
                 Return _gridLines
             End Get
-            Set(ByVal value As ModeSelectionB)
+            Set(ByVal value As GridLines)
                 _gridLines = value
                 InvalidateIfEnabled()
             End Set
         End Property
 
         <Category("GridOptions")> _
-        Public Property SelectionMode() As PriorityLevel
+        Public Property SelectionMode() As GridSelectionMode
             Get
                 Return _selectionMode
             End Get
-            Set(ByVal value As PriorityLevel)
+            Set(ByVal value As GridSelectionMode)
                 _selectionMode = value
                 InvalidateIfEnabled()
             End Set
@@ -634,11 +634,11 @@ Namespace App.Grid
         ''' repainting is off.
         ''' </summary>
         <Category("GridOptions")> _
-        Public Property ScrollBars() As ChannelKind
+        Public Property ScrollBars() As GridScrollBars
             Get
                 Return _scrollBars
             End Get
-            Set(ByVal value As ChannelKind)
+            Set(ByVal value As GridScrollBars)
                 _scrollBars = value
                 Redraw()
             End Set
@@ -697,15 +697,15 @@ Namespace App.Grid
         End Property
 
         ''' <summary>
-        ''' A value of 0 draws the current cell in inverted colours. Any other value uses
+        ''' Inverted draws the current cell in inverted colours. Custom uses
         ''' SelectedTextColor and SelectedBackColor.
         ''' </summary>
         <Category("GridAppearance")> _
-        Public Property SelectionAppearance() As ToggleState
+        Public Property SelectionAppearance() As SelectionColors
             Get
                 Return _selectionPalette
             End Get
-            Set(ByVal value As ToggleState)
+            Set(ByVal value As SelectionColors)
                 _selectionPalette = value
                 InvalidateIfEnabled()
             End Set
@@ -847,7 +847,7 @@ Namespace App.Grid
                 ' Number of data rows. When there are none, the sort has nothing to do.
                 Dim count As Integer = RowCount - FrozenRowCount
                 Select Case _columns.GetAt(columnIndex).GetColumnType()
-                    Case StatusLevel.Default
+                    Case ColumnType.Text
                         If numericText Then
                             If descending Then
                                 _rows.Sort(FrozenRowCount, count, New Row.NumericParseDescendingComparer(columnIndex))
@@ -859,13 +859,13 @@ Namespace App.Grid
                         Else
                             _rows.Sort(FrozenRowCount, count, New Row.TextAscendingComparer(columnIndex))
                         End If
-                    Case StatusLevel.Primary
+                    Case ColumnType.Numeric
                         If descending Then
                             _rows.Sort(FrozenRowCount, count, New Row.NumericDescendingComparer(columnIndex))
                         Else
                             _rows.Sort(FrozenRowCount, count, New Row.NumericAscendingComparer(columnIndex))
                         End If
-                    Case StatusLevel.Secondary
+                    Case ColumnType.DateTime
                         If descending Then
                             _rows.Sort(FrozenRowCount, count, New Row.DateDescendingComparer(columnIndex))
                         Else
@@ -1176,11 +1176,11 @@ Namespace App.Grid
         End Sub
 
         ''' <summary>
-        ''' Only clicks in the scrolled body (area 0) move the selection. Clicks on frozen cells
+        ''' Only clicks in the scrolled body (Body) move the selection. Clicks on frozen cells
         ''' only raise CellClicked.
         ''' </summary>
         Private Sub SelectCell(ByVal hit As HitTestResult)
-            If hit.Hit AndAlso hit.Area = 0 Then
+            If hit.Hit AndAlso hit.Area = CellArea.Body Then
                 If AllowEditing AndAlso TEdit.Visible Then
                     If CurrentRow < RowCount Then
                         ' Focus moves off the edit box before the commit and before the current
@@ -1215,7 +1215,7 @@ Namespace App.Grid
                 columnIndex = columnIndex - HScrollBar.Value
                 area += 2
             End If
-            Return New HitTestResult(columnIndex, rowIndex, CType(area, ModeSelectionA), True)
+            Return New HitTestResult(columnIndex, rowIndex, CType(area, CellArea), True)
         End Function
 
         ''' <summary>
@@ -1241,7 +1241,7 @@ Namespace App.Grid
                 End If
                 cellPos.Y += cellSize.Y
             Next
-            Return New HitTestResult(0, 0, ModeSelectionA.Default, False)
+            Return New HitTestResult(0, 0, CellArea.Body, False)
         End Function
 
         ''' <summary>
@@ -1276,9 +1276,9 @@ Namespace App.Grid
 
         Private Class HitTestResult
             Public Location As Point
-            Public Area As ModeSelectionA
+            Public Area As CellArea
             Public Hit As Boolean
-            Public Sub New(ByVal x As Integer, ByVal y As Integer, ByVal area As ModeSelectionA, ByVal hit As Boolean)
+            Public Sub New(ByVal x As Integer, ByVal y As Integer, ByVal area As CellArea, ByVal hit As Boolean)
                 Me.Location = New Point(x, y)
                 Me.Area = area
                 Me.Hit = hit
@@ -1310,7 +1310,7 @@ Namespace App.Grid
         ''' </summary>
         Public Class Column
             Private _width As Integer
-            Private _columnType As StatusLevel = StatusLevel.Default
+            Private _columnType As ColumnType = ColumnType.Text
             Friend _formatInfo As New FormatInfo
             Friend _index As Integer            'Номер столбца
             Private _owner As GridControl
@@ -1328,10 +1328,10 @@ Namespace App.Grid
                 _width = value
                 _owner.UpdateScrollAndInvalidate()
             End Sub
-            Public Function GetColumnType() As StatusLevel 'Тип col
+            Public Function GetColumnType() As ColumnType 'Тип col
                 Return _columnType
             End Function
-            Public Sub SetColumnType(ByVal value As StatusLevel) 'Задать Tип col
+            Public Sub SetColumnType(ByVal value As ColumnType) 'Задать Tип col
                 _columnType = value
                 _owner.ApplyColumnType(_index)
             End Sub
@@ -1584,7 +1584,7 @@ Namespace App.Grid
                 Dim foreBrush As New SolidBrush(_style._foreColor)
                 Dim backBrush As New SolidBrush(_style._backColor)
                 If state = 1 Then
-                    If _owner._selectionPalette = 0 Then
+                    If _owner._selectionPalette = SelectionColors.Inverted Then
                         ' Inverts the RGB bits and forces alpha to opaque. Example: white FFFFFFFF
                         ' gives 00000000, then with the alpha set gives FF000000, which is black.
                         foreBrush.Color = Color.FromArgb((Not foreBrush.Color.ToArgb()) Or &HFF000000)
@@ -1606,10 +1606,10 @@ Namespace App.Grid
                     End If
                 End If
                 Dim pen As New Pen(_owner._gridColor)
-                If (CInt(_owner.Style) And 1) > 0 Then
+                If (_owner.Style And GridLines.Horizontal) > 0 Then
                     g.DrawLine(pen, location.X, location.Y, location.X + cellSize.X, location.Y)
                 End If
-                If (CInt(_owner.Style) And 2) > 0 Then
+                If (_owner.Style And GridLines.Vertical) > 0 Then
                     g.DrawLine(pen, location.X, location.Y, location.X, location.Y + cellSize.Y)
                 End If
                 pen.Color = Color.Black
@@ -1628,16 +1628,16 @@ Namespace App.Grid
             Friend Overridable Sub DrawCellImage(ByVal location As Point, ByVal cellSize As Point, ByVal g As Graphics)
                 Dim imagePos As Point
                 With _style
-                    If (CInt(._alignment) And 1) > 0 Then
+                    If (._alignment And ImageAlignment.Left) > 0 Then
                         imagePos.X = location.X
-                    ElseIf (CInt(._alignment) And 2) > 0 Then
+                    ElseIf (._alignment And ImageAlignment.Right) > 0 Then
                         imagePos.X = location.X + cellSize.X - ._backgroundImage.Width
                     Else
                         imagePos.X = location.X + (cellSize.X - ._backgroundImage.Width) \ 2
                     End If
-                    If (CInt(._alignment) And 4) > 0 Then
+                    If (._alignment And ImageAlignment.Top) > 0 Then
                         imagePos.Y = location.Y
-                    ElseIf (CInt(._alignment) And 8) > 0 Then
+                    ElseIf (._alignment And ImageAlignment.Bottom) > 0 Then
                         imagePos.Y = location.Y + cellSize.Y - ._backgroundImage.Height
                     Else
                         imagePos.Y = location.Y + (cellSize.Y - ._backgroundImage.Height) \ 2
@@ -1839,7 +1839,7 @@ Namespace App.Grid
 
         Public Class CellStyle
             Public _backgroundImage As Image
-            Public _alignment As PermissionFlags
+            Public _alignment As ImageAlignment
             Public _font As Font
             Public _foreColor As Color
             Public _backColor As Color
@@ -1882,14 +1882,14 @@ Namespace App.Grid
         End Class
 
         Public Delegate Sub ScrolledHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer)
-        Public Delegate Sub CellDoubleClickHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal area As ModeSelectionA)
+        Public Delegate Sub CellDoubleClickHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal area As CellArea)
 
         Friend Enum SortDirection As Integer
             Ascending = 0
             Descending = 1
         End Enum
 
-        Public Delegate Sub CellClickHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal area As ModeSelectionA)
+        Public Delegate Sub CellClickHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal area As CellArea)
         Public Delegate Sub SelectionChangedHandler(ByVal rowIndex As Integer, ByVal columnIndex As Integer)
 #End Region
 

@@ -1,57 +1,57 @@
 Namespace App.Grid
-    Friend Enum ChannelKind
-        [Default]
-        Primary
-        Secondary
-        Tertiary
+    Friend Enum GridScrollBars
+        None
+        Horizontal
+        Vertical
+        Both
     End Enum
     ''' <summary>
-    ''' Byte-sized; Default is 0 and Primary is 1.
+    ''' Byte-sized; Inverted is 0 and Custom is 1.
     ''' </summary>
-    Friend Enum ToggleState As Byte
-        [Default]
-        Primary
+    Friend Enum SelectionColors As Byte
+        Inverted
+        Custom
     End Enum
 
-    Friend Enum StatusLevel
-        [Default]
-        Primary
-        Secondary
+    Friend Enum ColumnType
+        Text
+        Numeric
+        DateTime
     End Enum
 
-    Friend Enum PriorityLevel
-        [Default]
-        Primary
-        Secondary
-        Tertiary
+    Friend Enum GridSelectionMode
+        None
+        Row
+        Column
+        Cell
     End Enum
 
-    Friend Enum ModeSelectionA
-        [Default]
-        Primary
-        Secondary
-        Tertiary
+    Friend Enum CellArea
+        Body
+        FrozenRow
+        FrozenColumn
+        Corner
     End Enum
 
-    Friend Enum ModeSelectionB
-        [Default]
-        Primary
-        Secondary
-        Tertiary
+    Friend Enum GridLines
+        None
+        Horizontal
+        Vertical
+        Both
     End Enum
 
 End Namespace
 
 Namespace App.Grid
     ''' <summary>
-    ''' Values are separate bits 1, 2, 4 and 8, so flags combine with Or; Read Or Write is 3.
+    ''' Values are separate bits 1, 2, 4 and 8, so flags combine with Or; Left Or Top is 5.
     ''' </summary>
-    Friend Enum PermissionFlags
-        None
-        Read
-        Write
-        Execute = 4
-        Admin = 8
+    Friend Enum ImageAlignment
+        Center
+        Left
+        Right
+        Top = 4
+        Bottom = 8
     End Enum
 
 End Namespace
