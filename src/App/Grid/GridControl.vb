@@ -13,7 +13,7 @@ Namespace App.Grid
 
         ''' <summary>
         ''' The data area starts this many pixels in from the control's edge. Painting, hit testing
-        ''' and TEdit placement all add or subtract 4, so change them together.
+        ''' and TEdit placement all offset by it.
         ''' </summary>
         Private Const BorderSize As Integer = 4
         Private _columns As New ColumnCollection
@@ -1116,8 +1116,8 @@ Namespace App.Grid
         ''' </summary>
         Private Function HitTestBorder(ByVal location As Point) As Point
             Dim edge As Point
-            location.X -= 4
-            location.Y -= 4
+            location.X -= BorderSize
+            location.Y -= BorderSize
             ' Column edges are only found in the top band, as tall as row 0, and only when frozen
             ' rows exist. Row edges are only found in a band as wide as column 0, and only when
             ' frozen columns exist.
@@ -1220,13 +1220,13 @@ Namespace App.Grid
 
         ''' <summary>
         ''' Walks rows and columns from the scroll positions, as the first Paint pass does. The
-        ''' 4-pixel offset matches where DrawCell places cells. No hit returns (0,0) with Hit =
+        ''' BorderSize offset matches where DrawCell places cells. No hit returns (0,0) with Hit =
         ''' False.
         ''' </summary>
         Private Function HitTest(ByVal location As Point) As HitTestResult
             Dim cellPos As Point, cellSize As Point
-            location.X -= 4
-            location.Y -= 4
+            location.X -= BorderSize
+            location.Y -= BorderSize
             For rowIndex As Integer = VScrollBar.Value To _lastRow
                 cellSize.Y = DirectCast(_rows(rowIndex), Row).GetHeight()
                 If cellPos.Y <= location.Y And location.Y < cellPos.Y + cellSize.Y Then
@@ -1594,7 +1594,7 @@ Namespace App.Grid
                         backBrush.Color = _owner._selectedBackColor
                     End If
                 End If
-                location.Offset(4, 4)
+                location.Offset(BorderSize, BorderSize)
                 Dim bounds As New Rectangle(location.X, location.Y, cellSize.X, cellSize.Y)
                 g.FillRectangle(backBrush, bounds)
                 If cellSize.X > 4 And cellSize.Y > 4 Then
@@ -1712,7 +1712,7 @@ Namespace App.Grid
                 Dim foreBrush As New SolidBrush(_style._foreColor)
                 Dim backBrush As New SolidBrush(_style._backColor)
                 Dim pen As New Pen(Color.White)
-                location.Offset(4, 4)
+                location.Offset(BorderSize, BorderSize)
                 Dim bounds As New Rectangle(location.X, location.Y, cellSize.X, cellSize.Y)
                 g.FillRectangle(backBrush, bounds)
                 If cellSize.X > 4 And cellSize.Y > 4 Then
