@@ -174,7 +174,7 @@ Partial Class FModbusDoctor
     Me.PingToolButton.BackColor = System.Drawing.Color.WhiteSmoke
     resources.ApplyResources(Me.PingToolButton, StringTable.GetText162())
     Me.PingToolButton.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(51, Byte), Integer), CType(CType(89, Byte), Integer))
-    Me.PingToolButton.Image = My.Resources.GetBitmapOther()
+    Me.PingToolButton.Image = My.Resources.GammeDe
     Me.PingToolButton.Name = StringTable.GetText162()
     '
     'SepPing

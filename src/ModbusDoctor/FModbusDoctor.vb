@@ -722,7 +722,7 @@ Namespace ModbusDoctor
       ' RTU (type 0) gets a taller panel than TCP.
       If Me.configuration.ModbusType = 0 Then Me.EditConf.Size = New Size(237, 228) Else Me.EditConf.Size = New Size(237, 140)
       Me.EditConf.Visible = True
-      Me.PingToolButton.Image = My.Resources.GetBitmapOther()
+      Me.PingToolButton.Image = My.Resources.GammeDe
     End Sub
 
     ''' <summary>
@@ -779,7 +779,7 @@ Namespace ModbusDoctor
         Case 1
           Me.configuration.ModbusType = Config.ModbusTypes.TCP
           Me.master = Me.configuration.TCPMasterCourant()
-          Me.PingToolButton.Image = My.Resources.GetBitmapOther()
+          Me.PingToolButton.Image = My.Resources.GammeDe
       End Select
 
       Me.configuration.Sauve()
@@ -897,7 +897,7 @@ Namespace ModbusDoctor
 
       Try
         ' affichage de l'hourglasse
-        Me.PingToolButton.Image = My.Resources.GetBitmapOther()
+        Me.PingToolButton.Image = My.Resources.GammeDe
         Me.LStatus.Text = String.Format(StringTable.GetText143(), Me.configuration.IP)
         Me.LStatus.ForeColor = Color.Black
         Me.PingToolButton.Invalidate()
@@ -908,19 +908,19 @@ Namespace ModbusDoctor
         Using pinger As New System.Net.NetworkInformation.Ping()
           If pinger.Send(Me.configuration.IP).Status = System.Net.NetworkInformation.IPStatus.Success Then
             ' La requete
-            Me.PingToolButton.Image = My.Resources.GetBitmap()
+            Me.PingToolButton.Image = My.Resources.GammeFr
             Me.LStatus.Text = StringTable.GetText144()
             Me.LStatus.ForeColor = Color.Black
           Else
             ' Erreur
-            Me.PingToolButton.Image = My.Resources.GetBitmapAlt()
+            Me.PingToolButton.Image = My.Resources.GammeEn
             Me.LStatus.Text = StringTable.GetText145()
             Me.LStatus.ForeColor = Color.Red
           End If
         End Using
       Catch
 
-        Me.PingToolButton.Image = My.Resources.GetBitmapAlt()
+        Me.PingToolButton.Image = My.Resources.GammeEn
         Me.LStatus.Text = String.Format(StringTable.GetText146(), Me.configuration.IP)
         Me.LStatus.ForeColor = Color.Red
       End Try

@@ -49,7 +49,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GetBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property GammeFr() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("GammeFr", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -59,7 +59,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GetBitmapAlt() As System.Drawing.Bitmap
+        Friend ReadOnly Property GammeEn() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("GammeEn", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -69,7 +69,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GetBitmapOther() As System.Drawing.Bitmap
+        Friend ReadOnly Property GammeDe() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("GammeDe", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
