@@ -295,7 +295,7 @@ Namespace ModbusDoctor
 
     End Sub
 
-    Private Sub DisplayTitleButton()
+    Private Sub DisplayTitle()
 
       Dim fonction As Integer = Me.LFonctions.SelectedIndex
       ' The grid title uses the Modbus reference prefix: 0 for coils, 1 for discrete inputs, 3 for
@@ -460,11 +460,11 @@ Namespace ModbusDoctor
 
       End Select
 
-      Me.DisplayTitleButton()
+      Me.DisplayTitle()
 
     End Sub
 
-    Private Sub SelectTypeModbus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LModeDecHex.SelectedIndexChanged, DisplayModeComboBox.SelectedIndexChanged
+    Private Sub SelectModeAffichage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LModeDecHex.SelectedIndexChanged, DisplayModeComboBox.SelectedIndexChanged
 
       ' The word-swap box applies only to modes 3 and 4. The unsigned box applies only to modes 2
       ' and 3.
@@ -485,7 +485,7 @@ Namespace ModbusDoctor
 
       Me.DisplayRegistres()
       Me.AfficheValeurs()
-      Me.DisplayTitleButton()
+      Me.DisplayTitle()
 
     End Sub
 
@@ -623,7 +623,7 @@ Namespace ModbusDoctor
         ' Enter applies the value at once. SuppressKeyPress keeps the key from reaching the text
         ' box.
         Me.ModifieParametre(sender)
-        Me.DisplayTitleButton()
+        Me.DisplayTitle()
         e.SuppressKeyPress = True
       End If
     End Sub
@@ -631,7 +631,7 @@ Namespace ModbusDoctor
     Private Sub QuitteParametre(ByVal sender As Object, ByVal e As System.EventArgs) Handles TEsclave.Leave, TRegistre.Leave, TLongueur.Leave
       ' Leaving a field also applies it, so a value is kept without pressing Enter.
       Me.ModifieParametre(sender)
-      Me.DisplayTitleButton()
+      Me.DisplayTitle()
     End Sub
 
     Private Sub ArretCycle(ByVal sender As Object, ByVal e As System.EventArgs) Handles StopCycleButton.Click
@@ -728,7 +728,7 @@ Namespace ModbusDoctor
     ''' <summary>
     ''' Ouvre la connexion avec l'esclave.
     ''' </summary>
-    Private Sub EditComm(ByVal sender As Object, ByVal e As System.EventArgs) Handles BConnect.Click
+    Private Sub OuvreConnexion(ByVal sender As Object, ByVal e As System.EventArgs) Handles BConnect.Click
 
       Me.LStatus.ForeColor = Color.Black
       Me.LStatus.Text = StringTable.GetText127() & Me.master.GetSettingsSummary() & StringTable.GetText128()
@@ -751,7 +751,7 @@ Namespace ModbusDoctor
 
     End Sub
 
-    Private Sub EditComm1(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisconnectButtonProperty.Click
+    Private Sub FermeConnexion(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisconnectButtonProperty.Click
 
       If Me.master.ClosePort() Then
         ' Any cyclic run is stopped before the controls are re-enabled.
@@ -815,7 +815,7 @@ Namespace ModbusDoctor
     End Sub
 
 
-    Private Sub AnnuleEffaceEspion(ByVal sender As Object, ByVal e As System.EventArgs) Handles BEffaceEspion.Click
+    Private Sub EffaceEspion(ByVal sender As Object, ByVal e As System.EventArgs) Handles BEffaceEspion.Click
       Me.InfoGrid.RowCount = 0
     End Sub
 
@@ -876,7 +876,7 @@ Namespace ModbusDoctor
       resources = New System.ComponentModel.ComponentResourceManager(GetType(PropertyGridDialog))
       Me.EditConf.BFermer.Text = resources.GetString(StringTable.GetText141())
 
-      Me.DisplayTitleButton()
+      Me.DisplayTitle()
 
     End Sub
 
@@ -972,7 +972,7 @@ Namespace ModbusDoctor
     ''' Ouvre le site pour la mise à jour, appel de la fonction LienTorveTro_Click
     ''' </summary>
     ''' <param name="e">argument associé à l'evènement de saisie de l'utilisateur.</param>
-    Private Sub RevenirSurLEtablissement(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BUpdateDispo.Click
+    Private Sub OuvreMiseAJour(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BUpdateDispo.Click
       ' Arguments are passed as Nothing because the handler does not use them.
       Me.LienTorveTro_Click(Nothing, Nothing)
     End Sub
@@ -982,8 +982,8 @@ Namespace ModbusDoctor
     ''' </summary>
     ''' <param name="ligne">coordonnée de la ligne testée.</param>
     ''' <param name="colonne">coordonnée de la colonne testée.</param>
-    ''' <param name="ag">argument grille testée.</param>
-    Private Sub AfficheSaisieInterdite(ligne As Integer, colonne As Integer, ag As CellArea) Handles ValueGrid.CellDoubleClicked
+    ''' <param name="zone">zone de la grille cliquée.</param>
+    Private Sub AfficheSaisieValeur(ligne As Integer, colonne As Integer, zone As CellArea) Handles ValueGrid.CellDoubleClicked
       If Me.LFonctions.SelectedIndex > 1 Then
         Dim deplacement As Integer
         Select Case Me.DisplayModeComboBox.SelectedIndex
@@ -1036,7 +1036,7 @@ Namespace ModbusDoctor
     ''' </summary>
     ''' <param name="ligne">coordonnée de la ligne testée.</param>
     ''' <param name="colonne">coordonnée de la colonne testée.</param>
-    Private Sub EffaceSaisieFonction(ligne As Integer, colonne As Integer) Handles ValueGrid.SelectionChanged
+    Private Sub EmpecheColonneAdresse(ligne As Integer, colonne As Integer) Handles ValueGrid.SelectionChanged
       If Me.ValueGrid.CurrentColumn = 0 Then
         ' Column 0 is the frozen label column, so selection is moved to the value column.
         Me.ValueGrid.CurrentColumn = 1
