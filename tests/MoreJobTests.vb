@@ -105,8 +105,8 @@ Public Class MoreJobTests
                 Assert.Equal({"Lire", "Paramètres", "Octets", "Fermer"}, {main.ReadButton.Text, main.ConnectButtonProperty.Text, CStr(main.DisplayModeComboBox.Items(1)), Panel(main).BFermer.Text})
                 Assert.Equal("Adresse : 40001", main.LabAdr.Text)
                 WhenShown(Function(f) TypeOf f Is FEditValue, Sub(f)
-                                                                 cancel = DirectCast(f, FEditValue).CancelButton.Text
-                                                                 DirectCast(f, FEditValue).CancelButton.PerformClick()
+                                                                 cancel = DirectCast(f, FEditValue).BAnnuler.Text
+                                                                 DirectCast(f, FEditValue).BAnnuler.PerformClick()
                                                              End Sub)
                 Raise(main.ValueGrid, "CellDoubleClicked", 1, 1, CellArea.Body)
                 Assert.Equal("Annuler", cancel)

@@ -62,14 +62,14 @@ Partial Class FEditValue
         Me.Octet3Box = New System.Windows.Forms.TextBox
         Me.Octet2Box = New System.Windows.Forms.TextBox
         Me.Octet1Box = New System.Windows.Forms.TextBox
-        Me.Byte4Box = New System.Windows.Forms.TextBox
-        Me.Byte3Box = New System.Windows.Forms.TextBox
-        Me.Byte2Box = New System.Windows.Forms.TextBox
-        Me.Byte1Box = New System.Windows.Forms.TextBox
+        Me.Ascii4Box = New System.Windows.Forms.TextBox
+        Me.Ascii3Box = New System.Windows.Forms.TextBox
+        Me.Ascii2Box = New System.Windows.Forms.TextBox
+        Me.Ascii1Box = New System.Windows.Forms.TextBox
         Me.FloatBox = New System.Windows.Forms.TextBox
         Me.Word16FirstBox = New System.Windows.Forms.TextBox
         Me.Word32Box = New System.Windows.Forms.TextBox
-        Me.CancelButton = New System.Windows.Forms.Button
+        Me.BAnnuler = New System.Windows.Forms.Button
         Me.OctetsGroup = New System.Windows.Forms.GroupBox
         Me.Caption2Label = New System.Windows.Forms.Label
         Me.HexCheck = New System.Windows.Forms.CheckBox
@@ -350,25 +350,25 @@ Partial Class FEditValue
         resources.ApplyResources(Me.Octet1Box, "Octet1")
         Me.Octet1Box.Name = "Octet1"
         '
-        'Byte4Box
+        'Ascii4Box
         '
-        resources.ApplyResources(Me.Byte4Box, "A4")
-        Me.Byte4Box.Name = "A4"
+        resources.ApplyResources(Me.Ascii4Box, "A4")
+        Me.Ascii4Box.Name = "A4"
         '
-        'Byte3Box
+        'Ascii3Box
         '
-        resources.ApplyResources(Me.Byte3Box, "A3")
-        Me.Byte3Box.Name = "A3"
+        resources.ApplyResources(Me.Ascii3Box, "A3")
+        Me.Ascii3Box.Name = "A3"
         '
-        'Byte2Box
+        'Ascii2Box
         '
-        resources.ApplyResources(Me.Byte2Box, "A2")
-        Me.Byte2Box.Name = "A2"
+        resources.ApplyResources(Me.Ascii2Box, "A2")
+        Me.Ascii2Box.Name = "A2"
         '
-        'Byte1Box
+        'Ascii1Box
         '
-        resources.ApplyResources(Me.Byte1Box, "A1")
-        Me.Byte1Box.Name = "A1"
+        resources.ApplyResources(Me.Ascii1Box, "A1")
+        Me.Ascii1Box.Name = "A1"
         '
         'FloatBox
         '
@@ -385,11 +385,11 @@ Partial Class FEditValue
         resources.ApplyResources(Me.Word32Box, "Mot32")
         Me.Word32Box.Name = "Mot32"
         '
-        'CancelButton
+        'BAnnuler
         '
-        resources.ApplyResources(Me.CancelButton, "BAnnuler")
-        Me.CancelButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.CancelButton.Name = "BAnnuler"
+        resources.ApplyResources(Me.BAnnuler, "BAnnuler")
+        Me.BAnnuler.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.BAnnuler.Name = "BAnnuler"
         '
         'OctetsGroup
         '
@@ -467,13 +467,13 @@ Partial Class FEditValue
         Me.DetailGroup.Controls.Add(Me.Word16FirstBox)
         Me.DetailGroup.Controls.Add(Me.Binary2Box)
         Me.DetailGroup.Controls.Add(Me.Octet3Box)
-        Me.DetailGroup.Controls.Add(Me.Byte4Box)
+        Me.DetailGroup.Controls.Add(Me.Ascii4Box)
         Me.DetailGroup.Controls.Add(Me.Octet2Box)
         Me.DetailGroup.Controls.Add(Me.Binary1Box)
         Me.DetailGroup.Controls.Add(Me.Octet1Box)
-        Me.DetailGroup.Controls.Add(Me.Byte3Box)
-        Me.DetailGroup.Controls.Add(Me.Byte2Box)
-        Me.DetailGroup.Controls.Add(Me.Byte1Box)
+        Me.DetailGroup.Controls.Add(Me.Ascii3Box)
+        Me.DetailGroup.Controls.Add(Me.Ascii2Box)
+        Me.DetailGroup.Controls.Add(Me.Ascii1Box)
         Me.DetailGroup.Controls.Add(Me.Caption11Label)
         resources.ApplyResources(Me.DetailGroup, "CadreDétail")
         Me.DetailGroup.Name = "CadreDétail"
@@ -563,7 +563,7 @@ Partial Class FEditValue
         '
         resources.ApplyResources(Me, "$this")
         Me.ControlBox = False
-        Me.Controls.Add(Me.CancelButton)
+        Me.Controls.Add(Me.BAnnuler)
         Me.Controls.Add(Me.OkButton)
         Me.Controls.Add(Me.BitFrame)
         Me.Controls.Add(Me.DetailGroup)
@@ -581,10 +581,10 @@ Partial Class FEditValue
     End Sub
     Friend WithEvents BitFrame As System.Windows.Forms.GroupBox
     Friend WithEvents OkButton As System.Windows.Forms.Button
-    Friend WithEvents Byte1Box As System.Windows.Forms.TextBox
-    Friend WithEvents Byte2Box As System.Windows.Forms.TextBox
-    Friend WithEvents Byte4Box As System.Windows.Forms.TextBox
-    Friend WithEvents Byte3Box As System.Windows.Forms.TextBox
+    Friend WithEvents Ascii1Box As System.Windows.Forms.TextBox
+    Friend WithEvents Ascii2Box As System.Windows.Forms.TextBox
+    Friend WithEvents Ascii4Box As System.Windows.Forms.TextBox
+    Friend WithEvents Ascii3Box As System.Windows.Forms.TextBox
     Friend WithEvents Bit31Check As System.Windows.Forms.CheckBox
     Friend WithEvents Bit30Check As System.Windows.Forms.CheckBox
     Friend WithEvents Bit27Check As System.Windows.Forms.CheckBox
@@ -620,7 +620,7 @@ Partial Class FEditValue
     Friend WithEvents Word32Box As System.Windows.Forms.TextBox
     Friend WithEvents Word16FirstBox As System.Windows.Forms.TextBox
     Friend WithEvents FloatBox As System.Windows.Forms.TextBox
-    Friend WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents BAnnuler As System.Windows.Forms.Button
     Friend WithEvents Octet1Box As System.Windows.Forms.TextBox
     Friend WithEvents OctetsGroup As System.Windows.Forms.GroupBox
     Friend WithEvents Octet4Box As System.Windows.Forms.TextBox

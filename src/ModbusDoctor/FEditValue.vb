@@ -32,8 +32,8 @@ Public Class FEditValue
             Binary3Box.BackColor = Color.FromKnownColor(KnownColor.Control)
             Binary4Box.BackColor = Color.FromKnownColor(KnownColor.Control)
         End If
-        Byte3Box.Enabled = doubleMot
-        Byte4Box.Enabled = doubleMot
+        Ascii3Box.Enabled = doubleMot
+        Ascii4Box.Enabled = doubleMot
         Octet3Box.Enabled = doubleMot
         Octet4Box.Enabled = doubleMot
         Word16HighBox.Enabled = doubleMot
@@ -88,10 +88,10 @@ Public Class FEditValue
         End If
         ' The float is always decimal, whatever the hex option.
         FloatBox.Text = EditValue.GetFloat(0, SwapWordsCheck.Checked, SwapOctetsCheck.Checked).ToString(CultureInfo.CurrentUICulture)
-        Byte1Box.Text = Chr(EditValue.GetByte(0))
-        Byte2Box.Text = Chr(EditValue.GetByte(1))
-        Byte3Box.Text = Chr(EditValue.GetByte(2))
-        Byte4Box.Text = Chr(EditValue.GetByte(3))
+        Ascii1Box.Text = Chr(EditValue.GetByte(0))
+        Ascii2Box.Text = Chr(EditValue.GetByte(1))
+        Ascii3Box.Text = Chr(EditValue.GetByte(2))
+        Ascii4Box.Text = Chr(EditValue.GetByte(3))
         Binary1Box.Text = EditValue.GetBitString(0)
         Binary2Box.Text = EditValue.GetBitString(1)
         Binary3Box.Text = EditValue.GetBitString(2)
@@ -121,7 +121,7 @@ Public Class FEditValue
     ''' Edits are written into EditValue as soon as they are made, so Cancel does not restore it.
     ''' The caller must check the dialog result, which the designer sets to Cancel here.
     ''' </summary>
-    Private Sub bAnnuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+    Private Sub bAnnuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAnnuler.Click
         Me.Close()
     End Sub
 
@@ -172,29 +172,29 @@ Public Class FEditValue
         Refresher()
     End Sub
 
-    Private Sub LostFocusBit(ByVal sender As Object)
+    Private Sub LostFocusAscii(ByVal sender As Object)
         Dim lb As TextBox
         lb = CType(sender, TextBox)
         ' Dispatch uses the Name values set in the designer ("A1" to "A4"), not the field names,
         ' so renaming a control there silently stops its edits.
         Select Case lb.Name
             Case "A1"
-                If Len(Byte1Box.Text) > 0 AndAlso Byte1Box.Text <> Localization.StringTable.GetText86() Then
+                If Len(Ascii1Box.Text) > 0 AndAlso Ascii1Box.Text <> Localization.StringTable.GetText86() Then
                     ' Only the first character is kept, converted with Asc. An empty box leaves
                     ' the byte unchanged.
-                    EditValue.SetByte(CByte(Asc(Byte1Box.Text)), 0)
+                    EditValue.SetByte(CByte(Asc(Ascii1Box.Text)), 0)
                 End If
             Case "A2"
-                If Len(Byte2Box.Text) > 0 AndAlso Byte2Box.Text <> Localization.StringTable.GetText86() Then
-                    EditValue.SetByte(CByte(Asc(Byte2Box.Text)), 1)
+                If Len(Ascii2Box.Text) > 0 AndAlso Ascii2Box.Text <> Localization.StringTable.GetText86() Then
+                    EditValue.SetByte(CByte(Asc(Ascii2Box.Text)), 1)
                 End If
             Case "A3"
-                If Len(Byte3Box.Text) > 0 AndAlso Byte3Box.Text <> Localization.StringTable.GetText86() Then
-                    EditValue.SetByte(CByte(Asc(Byte3Box.Text)), 2)
+                If Len(Ascii3Box.Text) > 0 AndAlso Ascii3Box.Text <> Localization.StringTable.GetText86() Then
+                    EditValue.SetByte(CByte(Asc(Ascii3Box.Text)), 2)
                 End If
             Case "A4"
-                If Len(Byte4Box.Text) > 0 AndAlso Byte4Box.Text <> Localization.StringTable.GetText86() Then
-                    EditValue.SetByte(CByte(Asc(Byte4Box.Text)), 3)
+                If Len(Ascii4Box.Text) > 0 AndAlso Ascii4Box.Text <> Localization.StringTable.GetText86() Then
+                    EditValue.SetByte(CByte(Asc(Ascii4Box.Text)), 3)
                 End If
         End Select
         Refresher()
@@ -310,14 +310,14 @@ Public Class FEditValue
     End Sub
 
     Private Sub LostFocused(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
-    Byte1Box.LostFocus, Byte2Box.LostFocus, Byte3Box.LostFocus, Byte4Box.LostFocus, _
+    Ascii1Box.LostFocus, Ascii2Box.LostFocus, Ascii3Box.LostFocus, Ascii4Box.LostFocus, _
     Octet1Box.LostFocus, Octet2Box.LostFocus, Octet3Box.LostFocus, Octet4Box.LostFocus, _
     Word16FirstBox.LostFocus, Word16HighBox.LostFocus, Word32Box.LostFocus, FloatBox.LostFocus
         ' Skips focus changes caused while Refresher is rewriting boxes.
         If NoEvent Then Exit Sub
         Select Case CType(sender, Control).Name
             Case "A1", "A2", "A3", "A4"
-                LostFocusBit(sender)
+                LostFocusAscii(sender)
             Case "Octet1", "Octet2", "Octet3", "Octet4"
                 LostFocusByte(sender)
             Case "Mot16_1", "Mot16_2"
@@ -330,7 +330,7 @@ Public Class FEditValue
     End Sub
 
     Private Sub TextBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _
-    Byte1Box.KeyDown, Byte2Box.KeyDown, Byte3Box.KeyDown, Byte4Box.KeyDown, _
+    Ascii1Box.KeyDown, Ascii2Box.KeyDown, Ascii3Box.KeyDown, Ascii4Box.KeyDown, _
     Octet1Box.KeyDown, Octet2Box.KeyDown, Octet3Box.KeyDown, Octet4Box.KeyDown, _
     Word16FirstBox.KeyDown, Word16HighBox.KeyDown, Word32Box.KeyDown, FloatBox.KeyDown
         If NoEvent Then Exit Sub
@@ -339,7 +339,7 @@ Public Class FEditValue
         If e.KeyCode = Keys.Enter Then
             Select Case CType(sender, Control).Name
                 Case "A1", "A2", "A3", "A4"
-                    LostFocusBit(sender)
+                    LostFocusAscii(sender)
                 Case "Octet1", "Octet2", "Octet3", "Octet4"
                     LostFocusByte(sender)
                 Case "Mot16_1", "Mot16_2"
