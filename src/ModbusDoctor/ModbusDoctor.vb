@@ -73,8 +73,7 @@ Public Class TcpMaster
         ' file is missing or cannot be read.
         Dim leTcpMaster As New TcpMaster(StringTable.GetText10())
         Try
-            If File.Exists(url) = False Then
-            Else
+            If File.Exists(url) Then
                 Using leStream As StreamReader = New StreamReader(url)
                     Dim serializer As XmlSerializer = New XmlSerializer(GetType(TcpMaster))
                     ' Only the public read/write properties are restored: ProtocolIdentifier,
@@ -174,7 +173,6 @@ Public Class TcpMaster
             tMsg.FrameBytes.Add(&H6)
             tMsg.BuildRequest()
             WriteXmitToStream(tMsg.FrameBytes)
-            tMsg.Data.NumOctets()
             ' Register replies carry 9 bytes before the data: transaction id (2), protocol id (2),
             ' length (2), unit id (1), function code (1) and byte count (1). Each register adds 2
             ' bytes, so a read of 10 registers expects 29 bytes in total and copies 20.
@@ -300,7 +298,6 @@ Public Class TcpMaster
             tMsg.FrameBytes.Add(&H6)
             tMsg.BuildRequest()
             WriteXmitToStream(tMsg.FrameBytes)
-            tMsg.Data.NumOctets()
             ' Coil and input replies pack 8 bits per byte after the same 9-byte prefix. 10 coils
             ' give 9 + 1 = 10, and the remainder check below raises it to 11, so 2 data bytes are
             ' copied.

@@ -35,7 +35,7 @@ Namespace App.Grid
             ' The loop reads message(start) through message(start + length - 1). A shorter array
             ' throws IndexOutOfRangeException.
             For index As Integer = 0 To length - 1
-                crcValue = (crcValue Xor CInt(message(index + start)))
+                crcValue = (crcValue Xor message(index + start))
                 For bit As Integer = 0 To 7
                     ' This is the reflected form of the CRC-16 used by Modbus RTU: shift right,
                     ' and XOR with 0xA001 when the bit shifted out was 1.
@@ -77,13 +77,13 @@ Namespace App.Grid
 
             ' The received CRC is rebuilt from the last two bytes within length, low byte first.
             ' For example, 0x84 followed by 0x0A gives 0x0A84. Any bytes past length are ignored.
-            Dim _sumCrc As UShort = CType(message(length - 2) + CType(Convert.ToUInt16(message(length - 1)) << 8, UShort), UInt16)
+            Dim receivedCrc As UShort = message(length - 2) + (Convert.ToUInt16(message(length - 1)) << 8)
             ' This overwrites the shared value. After the call, GetCrc returns the CRC computed
             ' over the reply, not the one the reply carried.
             ComputeCrc(message, 0, length - 2)           'Calcola l'Crc del messaggio
 
             'Controlla se Crc è uguale alla somma ricevuta
-            Return _sumCrc = GetCrc()
+            Return receivedCrc = GetCrc()
         End Function
 
         ''' <summary>
