@@ -19,8 +19,11 @@ socat pty,link="$out/COM4",raw,echo=0 pty,link="$out/RAW4",raw,echo=0 & pids+=($
 sleep 1
 /usr/bin/python3 stubs/modbus_slave.py rtu "$out/SLAVE3" >/dev/null 2>&1 & pids+=($!)
 sleep 2
-SITE_DIR=$site xvfb-run -a env LD_PRELOAD="$out/pty_modem.so" mono \
-  "$runner" "$out/Tests.dll" -parallel none "$@" | tee "$site/log"
+# -noreset: Mono connects to the display twice at its start, and a server that resets when the
+# first connection closes refuses the second for a while. -noappdomain: unloading the tests'
+# application domain aborts Mono's timer thread and can hang the runner at its end.
+SITE_DIR=$site xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" env LD_PRELOAD="$out/pty_modem.so" mono \
+  "$runner" "$out/Tests.dll" -parallel none -noappdomain "$@" | tee "$site/log"
 status=${PIPESTATUS[0]}
 read -r total errors failed skipped <<< "$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$site/log" | grep -o '[0-9]*' | tr '\n' ' ')"
 echo "$((total - errors - failed - skipped)) passed, $((errors + failed)) failed, $skipped skipped"
