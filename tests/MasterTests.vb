@@ -35,8 +35,9 @@ Public Class MasterTests
         ' and stays unconnected.
         Dim busy As New TcpListener(IPAddress.Loopback, 0)
         busy.Start(1)
-        Dim fillers As TcpClient() = {New TcpClient("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port), New TcpClient("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port)}
-        Using late As New TcpMaster("127.0.0.1", CType(busy.LocalEndpoint, IPEndPoint).Port) With {.TimeOut = 200}
+        Dim full As Integer = CType(busy.LocalEndpoint, IPEndPoint).Port
+        Dim fillers As TcpClient() = {New TcpClient("127.0.0.1", full), New TcpClient("127.0.0.1", full)}
+        Using late As New TcpMaster("127.0.0.1", full) With {.TimeOut = 200}
             Assert.False(late.Connect())
             busy.AcceptTcpClient().Close()
             busy.AcceptTcpClient().Close()
